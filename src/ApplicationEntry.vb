@@ -1,0 +1,9 @@
+Friend Module ApplicationEntry
+    ''' <summary>
+    ''' STAThread is required for Windows Forms dialogs and COM components on this thread.
+    ''' </summary>
+    <STAThread>
+    Private Sub Main()
+        AppConfig.Start()
+    End Sub
+End Module

@@ -1,0 +1,11 @@
+''' <summary>
+''' Activation exception with a fixed message and no arguments.
+''' </summary>
+Public NotInheritable Class EntityKindThree
+    Inherits ActivationException
+#Region "Costruttori"
+    Public Sub New()
+        MyBase.New(StringTable.aba(-890344277))
+    End Sub
+#End Region
+End Class

@@ -1,0 +1,7 @@
+Imports Newtonsoft.Json.Linq
+
+Public Class OperationResult
+    Inherits synoTro.clsRisultatoOperazione
+
+    Private _risultatoChiamataWebApi As String
+End Class
