@@ -3,7 +3,7 @@ Friend Module ApplicationEntry
     ''' STAThread is required for Windows Forms dialogs and COM components on this thread.
     ''' </summary>
     <STAThread>
-    Private Sub Main()
+    Friend Sub Main()
         AppConfig.Start()
     End Sub
 End Module

@@ -136,10 +136,10 @@ Public Class RestClientBase
             Try
                 stream = req.GetRequestStream()
             Catch webEx As WebException
-                AppConfig.mf().ajy().nx(StringTable.aba(-890348098), webEx)
+                AppConfig.mf().GetLogger().nx(StringTable.aba(-890348098), webEx)
                 Throw
             Catch ex As Exception
-                AppConfig.mf().ajy().nx(StringTable.aba(-890348098), ex)
+                AppConfig.mf().GetLogger().nx(StringTable.aba(-890348098), ex)
                 Throw
             End Try
 
@@ -172,9 +172,9 @@ Public Class RestClientBase
             ew.SetExtraDetails(ew.GetExtraDetails() & String.Format(StringTable.aba(-890348461), Me._baseUrl))
             ew.ShowReportDialog()
             If String.IsNullOrWhiteSpace(returnValue) Then
-                AppConfig.mf().ajy().ny("Errore sviluppo chiamata Web API", 80)
+                AppConfig.mf().GetLogger().ny("Errore sviluppo chiamata Web API", 80)
             Else
-                AppConfig.mf().ajy().ny("Errore sviluppo chiamata Web API: " & returnValue, 80)
+                AppConfig.mf().GetLogger().ny("Errore sviluppo chiamata Web API: " & returnValue, 80)
             End If
 
             Return returnValue

@@ -1,0 +1,58 @@
+Namespace Global
+    ''' <summary>
+    ''' The program's hidden images and data. They stay hidden here: each image is a blank
+    ''' placeholder and the bundled public key has no bytes.
+    ''' </summary>
+    Public NotInheritable Class ImageResources
+        Private Shared Function Blank() As Image
+            Return New Bitmap(16, 16)
+        End Function
+
+        Friend Shared Function ey() As Image
+            Return Blank()
+        End Function
+        Friend Shared Function ez() As Image
+            Return Blank()
+        End Function
+        Friend Shared Function fa() As Image
+            Return Blank()
+        End Function
+        Friend Shared Function fd() As Image
+            Return Blank()
+        End Function
+        Friend Shared Function ff() As Image
+            Return Blank()
+        End Function
+        Friend Shared Function fg() As Image
+            Return Blank()
+        End Function
+        Friend Shared Function fh() As Image
+            Return Blank()
+        End Function
+        Friend Shared Function fc() As DevExpress.Utils.Svg.SvgImage
+            Return New DevExpress.Utils.Svg.SvgImage()
+        End Function
+        Friend Shared ReadOnly Property clock_32x32 As DevExpress.Utils.Svg.SvgImage
+            Get
+                Return New DevExpress.Utils.Svg.SvgImage()
+            End Get
+        End Property
+        Friend Shared ReadOnly Property btnOk As Image
+            Get
+                Return Blank()
+            End Get
+        End Property
+        Friend Shared ReadOnly Property btnAnnulla As Image
+            Get
+                Return Blank()
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The bundled public key in PEM form.
+        ''' </summary>
+        Friend Shared Function fe() As Byte()
+            Return New Byte() {}
+        End Function
+    End Class
+End Namespace

@@ -1,0 +1,52 @@
+''' <summary>
+''' The error dialog that ErrorReport opens: the summary, the explanation and an OK button.
+''' </summary>
+Public NotInheritable Class RegistrationForm
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Private ReadOnly report As ErrorReport
+    Private ReadOnly summaryLabel As New Label() With {.Dock = DockStyle.Top, .Height = 48, .Padding = New Padding(8)}
+    Private ReadOnly explanationLabel As New Label() With {.Dock = DockStyle.Fill, .Padding = New Padding(8)}
+    Private ReadOnly okButton As New Button() With {.Dock = DockStyle.Bottom, .Height = 32, .Text = "OK", .DialogResult = DialogResult.OK}
+
+    Public Sub New(ByVal report As ErrorReport)
+        Me.report = report
+        Text = report.GetApplicationTitle()
+        ClientSize = New Size(460, 220)
+        StartPosition = FormStartPosition.CenterScreen
+        FormBorderStyle = FormBorderStyle.FixedDialog
+        MaximizeBox = False
+        MinimizeBox = False
+        summaryLabel.Font = New Font(Font, FontStyle.Bold)
+        Controls.Add(explanationLabel)
+        Controls.Add(summaryLabel)
+        Controls.Add(okButton)
+        AcceptButton = okButton
+    End Sub
+
+    Public Sub SetUserName(ByVal text As String)
+        summaryLabel.Text = text
+    End Sub
+
+    Public Sub SetDisplayName(ByVal text As String)
+        explanationLabel.Text = text
+    End Sub
+
+    ''' <summary>
+    ''' Records the report in the log without showing anything. It must not fail into a new report,
+    ''' so a log that cannot be written is left alone.
+    ''' </summary>
+    Public Sub SendRegistration()
+        Try
+            Dim logger As AppLogger = If(AppConfig.mf() Is Nothing, Nothing, AppConfig.mf().GetLogger())
+            If logger IsNot Nothing Then
+                logger.nx(report.GetReportText(), report.GetException())
+            Else
+                Using own As New AppLogger()
+                    own.nx(report.GetReportText(), report.GetException())
+                End Using
+            End If
+        Catch
+        End Try
+    End Sub
+End Class
