@@ -29,6 +29,15 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub ClosingTheMainFormDoesNotEndIt()
+        Dim form As frmMainMenu = TestSupport.MainMenu()
+        TestSupport.AnswerDialogs(Sub() form.Show())
+        TestSupport.AnswerDialogs(Sub() form.Close())
+        Assert.False(form.IsDisposed)
+        Assert.True(form.Visible)
+    End Sub
+
+    <Fact>
     Public Sub TheRegistryStoreSavesAndLoadsAKeysPairs()
         Dim key As String = "tests-" & Guid.NewGuid().ToString("N")
         Assert.Null(RegistrySettingsStore.LoadRegistrySettings(key))
@@ -37,5 +46,6 @@ Public Class SettingsTests
         Dim loaded As Dictionary(Of String, String) = RegistrySettingsStore.LoadRegistrySettings(key)
         Assert.Equal("1", loaded("a"))
         Assert.Equal("3", loaded("b"))
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(key)
     End Sub
 End Class
