@@ -11,18 +11,15 @@ Namespace CALTEVEX.COM
             registryUser
         End Enum
 
-        Private ReadOnly _storage As eTipoStorage
-
         Public Sub New(storage As eTipoStorage)
-            _storage = storage
         End Sub
 
         ''' <summary>The program's own part of the registry path, below "Software".</summary>
-        Public Property percorso As String = String.Empty
+        Public Property percorso As String
 
+        ''' <summary>"Software\percorso\section", leaving out the empty parts.</summary>
         Private Function KeyPath(section As String) As String
-            Dim parts = New String() {"Software", percorso, section}.Where(Function(p) Not String.IsNullOrEmpty(p)).Select(Function(p) p.Trim("\"c))
-            Return String.Join("\", parts.Where(Function(p) p.Length > 0))
+            Return String.Join("\", {"Software", percorso, section}.Where(Function(p) p <> ""))
         End Function
 
         ''' <summary>
@@ -32,13 +29,11 @@ Namespace CALTEVEX.COM
         ''' </summary>
         Public Function getValue(Of T)(name As String, defaultValue As T, section As String) As T
             Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(KeyPath(section), False)
-                If key Is Nothing Then Return defaultValue
-                Dim stored As Object = key.GetValue(If(name, String.Empty))
+                Dim stored As Object = key?.GetValue(name)
                 If stored Is Nothing Then Return defaultValue
-                If TypeOf stored Is T Then Return CType(stored, T)
                 Try
-                    Return CType(CTypeDynamic(CStr(stored), GetType(T)), T)
-                Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is FormatException OrElse TypeOf ex Is OverflowException
+                    Return CType(CTypeDynamic(stored, GetType(T)), T)
+                Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is FormatException
                     Return defaultValue
                 End Try
             End Using
@@ -47,7 +42,7 @@ Namespace CALTEVEX.COM
         ''' <summary>Stores value (as text) under name in section, creating the key when missing.</summary>
         Public Sub setValue(name As String, value As String, section As String)
             Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(KeyPath(section))
-                key.SetValue(If(name, String.Empty), If(value, String.Empty), RegistryValueKind.String)
+                key.SetValue(name, value, RegistryValueKind.String)
             End Using
         End Sub
     End Class

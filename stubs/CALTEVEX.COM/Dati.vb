@@ -7,7 +7,7 @@ Imports DevExpress.Data.Filtering
 
 Namespace CALTEVEX.COM.dati
 
-    ''' <summary>Common base: the key gid (a new Guid is given on the first save when it is empty).</summary>
+    ''' <summary>Common base: the key gid, which the program sets before the first save.</summary>
     Public MustInherit Class datiBase
         Inherits XPLiteObject
         Protected Sub New(session As Session)

@@ -10,26 +10,21 @@ Namespace CALTEVEX.COM.Sicurezza
     End Enum
 
     Public Class dnCrypt
-        Private ReadOnly _algorithm As eALGORITMO
-
         Public Sub New()
-            Me.New(eALGORITMO.XorXor)
         End Sub
 
         Public Sub New(algorithm As eALGORITMO)
-            _algorithm = algorithm
         End Sub
 
         Public Property iv As Byte()
         Public Property key As Byte()
 
-        ''' <summary>Base64 of (UTF-8 bytes of text) xor key xor iv; Nothing is taken as "".</summary>
+        ''' <summary>Base64 of (UTF-8 bytes of text) xor key xor iv.</summary>
         Public Function Codifica(text As String) As String
-            Dim data As Byte() = Encoding.UTF8.GetBytes(If(text, String.Empty))
-            Dim k As Byte() = key, v As Byte() = iv
+            Dim data As Byte() = Encoding.UTF8.GetBytes(text)
             For i As Integer = 0 To data.Length - 1
-                If k IsNot Nothing AndAlso k.Length > 0 Then data(i) = data(i) Xor k(i Mod k.Length)
-                If v IsNot Nothing AndAlso v.Length > 0 Then data(i) = data(i) Xor v(i Mod v.Length)
+                If key.Length > 0 Then data(i) = data(i) Xor key(i Mod key.Length)
+                If iv.Length > 0 Then data(i) = data(i) Xor iv(i Mod iv.Length)
             Next
             Return Convert.ToBase64String(data)
         End Function

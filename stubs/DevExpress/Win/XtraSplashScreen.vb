@@ -2,16 +2,12 @@
 ' to be had here): SplashScreenManager shows one wait form at a time (a WaitForm subclass, such as
 ' the program's WaitForm1) on the calling (UI) thread, non-modal and centred on its parent, and
 ' closes it; the wait form's ProgressPanel draws a turning wheel with a caption and a description.
-Imports System.ComponentModel
 Imports DevExpress.Utils
 Imports DevExpress.XtraWaitForm
 
 Namespace DevExpress.XtraWaitForm
 
     Public Enum ShowFormOnTopMode
-        [Default] = 0
-        ObsoleteAboveParent = 1
-        AboveParent = 2
         AboveAll = 3
     End Enum
 
@@ -19,37 +15,17 @@ Namespace DevExpress.XtraWaitForm
     Public Class WaitForm
         Inherits DevExpress.XtraEditors.XtraForm
 
-        Private _caption As String = String.Empty
-        Private _description As String = String.Empty
-
         Public Sub New()
             FormBorderStyle = FormBorderStyle.None
             ShowInTaskbar = False
-            ControlBox = False
-            MaximizeBox = False
-            MinimizeBox = False
         End Sub
 
-        Public Property ShowOnTopMode As ShowFormOnTopMode = ShowFormOnTopMode.Default
-
-        Public ReadOnly Property Caption As String
-            Get
-                Return _caption
-            End Get
-        End Property
-
-        Public ReadOnly Property Description As String
-            Get
-                Return _description
-            End Get
-        End Property
+        Public Property ShowOnTopMode As ShowFormOnTopMode
 
         Public Overridable Sub SetCaption(caption As String)
-            _caption = If(caption, String.Empty)
         End Sub
 
         Public Overridable Sub SetDescription(description As String)
-            _description = If(description, String.Empty)
         End Sub
 
         Public Overridable Sub ProcessCommand(cmd As [Enum], arg As Object)
@@ -64,12 +40,6 @@ Namespace DevExpress.XtraWaitForm
         End Sub
     End Class
 
-    Public Enum WaitingAnimatorType
-        [Default] = 0
-        Line = 1
-        Ring = 2
-    End Enum
-
     ''' <summary>A wheel of dots with a caption and, below it, a description.</summary>
     Public Class ProgressPanel
         Inherits Control
@@ -81,32 +51,25 @@ Namespace DevExpress.XtraWaitForm
         Private ReadOnly _timer As New Timer() With {.Interval = 100}
 
         Private Const WheelSize As Integer = 24
+        Private Const AnimationToTextDistance As Integer = 8
 
         Public Sub New()
             SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint Or
                      ControlStyles.ResizeRedraw Or ControlStyles.SupportsTransparentBackColor, True)
             AddHandler _timer.Tick, AddressOf OnTick
-            AddHandler Appearance.Changed, AddressOf AppearanceChanged
-            AddHandler AppearanceCaption.Changed, AddressOf AppearanceChanged
-            AddHandler AppearanceDescription.Changed, AddressOf AppearanceChanged
         End Sub
 
         Public ReadOnly Property Appearance As New AppearanceObject()
         Public ReadOnly Property AppearanceCaption As New AppearanceObject()
         Public ReadOnly Property AppearanceDescription As New AppearanceObject()
-        Public Property ImageHorzOffset As Integer = 20
-        Public Property ShowCaption As Boolean = True
-        Public Property ShowDescription As Boolean = True
-        Public Property WaitAnimationType As WaitingAnimatorType = WaitingAnimatorType.Default
-        Public Property BarAnimationElementThickness As Integer = 5
-        Public Property AnimationToTextDistance As Integer = 8
+        Public Property ImageHorzOffset As Integer
 
         Public Property Caption As String
             Get
                 Return _caption
             End Get
             Set(value As String)
-                _caption = If(value, String.Empty)
+                _caption = value
                 TextChangedInPanel()
             End Set
         End Property
@@ -116,7 +79,7 @@ Namespace DevExpress.XtraWaitForm
                 Return _description
             End Get
             Set(value As String)
-                _description = If(value, String.Empty)
+                _description = value
                 TextChangedInPanel()
             End Set
         End Property
@@ -132,25 +95,9 @@ Namespace DevExpress.XtraWaitForm
             End Set
         End Property
 
-        Private Function CaptionFont() As Font
-            Return AppearanceCaption.GetFont(Appearance.GetFont(Font))
-        End Function
-
-        Private Function DescriptionFont() As Font
-            Return AppearanceDescription.GetFont(Appearance.GetFont(Font))
-        End Function
-
-        Private Sub AppearanceChanged(sender As Object, e As EventArgs)
-            If Appearance.Options.UseBackColor AndAlso Not Appearance.BackColor.IsEmpty Then BackColor = Appearance.BackColor
-            TextChangedInPanel()
-        End Sub
-
         Private Sub TextChangedInPanel()
-            If _autoHeight Then
-                Dim h As Integer = GetPreferredSize(Size.Empty).Height
-                If Dock = DockStyle.None OrElse Dock = DockStyle.Top OrElse Dock = DockStyle.Bottom Then Height = h
-                If Parent IsNot Nothing Then Parent.PerformLayout()
-            End If
+            ' The docked panel's height follows its preferred size through the parent's layout.
+            If _autoHeight Then Parent.PerformLayout()
             Invalidate()
             PaintNow()
         End Sub
@@ -160,38 +107,30 @@ Namespace DevExpress.XtraWaitForm
         ''' new texts cannot wait for a paint message.
         ''' </summary>
         Private Sub PaintNow()
-            If Not IsHandleCreated OrElse Not Visible OrElse Width <= 0 OrElse Height <= 0 Then Return
-            Try
-                Using g As Graphics = CreateGraphics()
-                    Dim back As Color = BackColor
-                    Dim p As Control = Parent
-                    While back.A < 255 AndAlso p IsNot Nothing
-                        back = p.BackColor
-                        p = p.Parent
-                    End While
-                    If back.A < 255 Then back = SystemColors.Control
-                    ' The 1 px edges are left alone: the wait form draws its frame there.
-                    Using b As New SolidBrush(back)
-                        g.FillRectangle(b, 1, 0, Width - 2, Height)
-                    End Using
-                    DrawContent(g)
+            If Not IsHandleCreated OrElse Not Visible Then Return
+            Using g As Graphics = CreateGraphics()
+                Dim back As Color = BackColor
+                Dim p As Control = Parent
+                While back.A < 255
+                    back = p.BackColor
+                    p = p.Parent
+                End While
+                ' The 1 px edges are left alone: the wait form draws its frame there.
+                Using b As New SolidBrush(back)
+                    g.FillRectangle(b, 1, 0, Width - 2, Height)
                 End Using
-            Catch ex As Exception
-                ' Painting now is only a help; the normal paint follows.
-            End Try
+                DrawContent(g)
+            End Using
         End Sub
 
+        ''' <summary>The caption and the description, each with its font; an empty one is left out.</summary>
+        Private Function Texts() As IEnumerable(Of Tuple(Of String, Font))
+            Return {Tuple.Create(_caption, AppearanceCaption.Font), Tuple.Create(_description, AppearanceDescription.Font)}.Where(Function(t) t.Item1 <> "")
+        End Function
+
         Private Function TextBlockSize() As Size
-            Dim w As Integer = 0, h As Integer = 0
-            If ShowCaption AndAlso _caption.Length > 0 Then
-                Dim s As Size = TextRenderer.MeasureText(_caption, CaptionFont())
-                w = Math.Max(w, s.Width) : h += s.Height
-            End If
-            If ShowDescription AndAlso _description.Length > 0 Then
-                Dim s As Size = TextRenderer.MeasureText(_description, DescriptionFont())
-                w = Math.Max(w, s.Width) : h += s.Height
-            End If
-            Return New Size(w, h)
+            Dim sizes = Texts().Select(Function(t) TextRenderer.MeasureText(t.Item1, t.Item2)).ToList()
+            Return New Size(sizes.Select(Function(z) z.Width).DefaultIfEmpty().Max(), sizes.Sum(Function(z) z.Height))
         End Function
 
         Public Overrides Function GetPreferredSize(proposedSize As Size) As Size
@@ -200,13 +139,14 @@ Namespace DevExpress.XtraWaitForm
                             Math.Max(WheelSize, t.Height) + 6)
         End Function
 
-        Protected Overrides Sub OnVisibleChanged(e As EventArgs)
-            MyBase.OnVisibleChanged(e)
+        Protected Overrides Sub OnHandleCreated(e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            If Appearance.Options.UseBackColor Then BackColor = Appearance.BackColor
             _timer.Enabled = Visible
         End Sub
 
-        Protected Overrides Sub OnHandleCreated(e As EventArgs)
-            MyBase.OnHandleCreated(e)
+        Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+            MyBase.OnVisibleChanged(e)
             _timer.Enabled = Visible
         End Sub
 
@@ -236,21 +176,13 @@ Namespace DevExpress.XtraWaitForm
             Next
 
             Dim textX As Integer = wheel.Right + AnimationToTextDistance
-            Dim t As Size = TextBlockSize()
-            Dim y As Integer = (Height - t.Height) \ 2
-            Dim fore As Color = Appearance.GetForeColor(ForeColor)
+            Dim y As Integer = (Height - TextBlockSize().Height) \ 2
             Dim flags As TextFormatFlags = TextFormatFlags.Left Or TextFormatFlags.NoPrefix Or TextFormatFlags.EndEllipsis Or TextFormatFlags.SingleLine
-            If ShowCaption AndAlso _caption.Length > 0 Then
-                Dim f As Font = CaptionFont()
-                Dim h As Integer = TextRenderer.MeasureText(_caption, f).Height
-                TextRenderer.DrawText(g, _caption, f, New Rectangle(textX, y, Math.Max(0, Width - textX), h), AppearanceCaption.GetForeColor(fore), flags)
+            For Each part In Texts()
+                Dim h As Integer = TextRenderer.MeasureText(part.Item1, part.Item2).Height
+                TextRenderer.DrawText(g, part.Item1, part.Item2, New Rectangle(textX, y, Width - textX, h), ForeColor, flags)
                 y += h
-            End If
-            If ShowDescription AndAlso _description.Length > 0 Then
-                Dim f As Font = DescriptionFont()
-                Dim h As Integer = TextRenderer.MeasureText(_description, f).Height
-                TextRenderer.DrawText(g, _description, f, New Rectangle(textX, y, Math.Max(0, Width - textX), h), AppearanceDescription.GetForeColor(fore), flags)
-            End If
+            Next
         End Sub
 
         Protected Overrides Sub Dispose(disposing As Boolean)
@@ -268,115 +200,42 @@ Namespace DevExpress.XtraSplashScreen
     ''' the open one (Nothing when none is open). Everything runs on the calling (UI) thread.
     ''' </summary>
     Public Class SplashScreenManager
-        Inherits Component
-
         Private Shared _default As SplashScreenManager
 
-        Private ReadOnly _parentForm As Form
-        Private ReadOnly _formType As Type
         Private _form As WaitForm
 
-        Public Sub New()
-        End Sub
-
+        ''' <summary>The manager a form's designer makes; the wait form is shown with ShowForm.</summary>
         Public Sub New(parentForm As Form, splashFormType As Type, useFadeIn As Boolean, useFadeOut As Boolean)
-            _parentForm = parentForm
-            _formType = splashFormType
-            Me.UseFadeIn = useFadeIn
-            Me.UseFadeOut = useFadeOut
         End Sub
 
-        Public Property UseFadeIn As Boolean
-        Public Property UseFadeOut As Boolean
-        Public Property ClosingDelay As Integer
-
-        Public ReadOnly Property ParentForm As Form
-            Get
-                Return _parentForm
-            End Get
-        End Property
-
-        Public ReadOnly Property ActiveSplashFormTypeInfo As Type
-            Get
-                Return _formType
-            End Get
-        End Property
+        Private Sub New()
+        End Sub
 
         ''' <summary>The manager of the open wait form, or Nothing.</summary>
         Public Shared ReadOnly Property [Default] As SplashScreenManager
             Get
-                If _default IsNot Nothing AndAlso (_default._form Is Nothing OrElse _default._form.IsDisposed) Then _default = Nothing
                 Return _default
             End Get
         End Property
 
-        Public Shared ReadOnly Property IsSplashFormVisible As Boolean
-            Get
-                Return [Default] IsNot Nothing
-            End Get
-        End Property
-
-        Public ReadOnly Property IsSplashFormVisibleInstance As Boolean
-            Get
-                Return _form IsNot Nothing AndAlso Not _form.IsDisposed
-            End Get
-        End Property
-
-        Public Shared Sub ShowForm(formType As Type)
-            ShowForm(Nothing, formType, True, True, True)
-        End Sub
-
-        Public Shared Sub ShowForm(parentForm As Form, formType As Type)
-            ShowForm(parentForm, formType, True, True, True)
-        End Sub
-
-        Public Shared Sub ShowForm(parentForm As Form, formType As Type, useFadeIn As Boolean, useFadeOut As Boolean)
-            ShowForm(parentForm, formType, useFadeIn, useFadeOut, True)
-        End Sub
-
         ''' <summary>
         ''' Creates the wait form of the given type and shows it, non-modal, owned by and centred
-        ''' on the parent form. When one is already open it throws InvalidOperationException if
-        ''' asked to, else does nothing.
+        ''' on the parent form. When one is already open it does nothing.
         ''' </summary>
         Public Shared Sub ShowForm(parentForm As Form, formType As Type, useFadeIn As Boolean, useFadeOut As Boolean, throwExceptionIfAlreadyOpened As Boolean)
-            If formType Is Nothing Then Throw New ArgumentNullException(NameOf(formType))
-            If Not GetType(WaitForm).IsAssignableFrom(formType) Then
-                Throw New ArgumentException("The splash form type must derive from DevExpress.XtraWaitForm.WaitForm: " & formType.FullName, NameOf(formType))
-            End If
-            If [Default] IsNot Nothing Then
-                If throwExceptionIfAlreadyOpened Then Throw New InvalidOperationException("Splash Form has already been opened.")
-                Return
-            End If
-            Dim manager As New SplashScreenManager(parentForm, formType, useFadeIn, useFadeOut)
-            manager.ShowWaitForm()
-        End Sub
-
-        ''' <summary>Shows this manager's wait form (see ShowForm).</summary>
-        Public Sub ShowWaitForm()
-            If [Default] IsNot Nothing Then Throw New InvalidOperationException("Splash Form has already been opened.")
-            If _formType Is Nothing Then Throw New InvalidOperationException("No splash form type is set.")
-            Dim f As WaitForm = CType(Activator.CreateInstance(_formType), WaitForm)
-            _form = f
-            _default = Me
+            If _default IsNot Nothing Then Return
+            Dim f As WaitForm = CType(Activator.CreateInstance(formType), WaitForm)
+            _default = New SplashScreenManager() With {._form = f}
 
             f.StartPosition = FormStartPosition.Manual
-            f.ShowInTaskbar = False
             If f.ShowOnTopMode = ShowFormOnTopMode.AboveAll Then f.TopMost = True
             ' Let an AutoSize form take its size before it is placed.
             f.PerformLayout()
-            Dim parent As Form = _parentForm
-            Dim usable As Boolean = parent IsNot Nothing AndAlso Not parent.IsDisposed AndAlso parent.Visible AndAlso
-                                    parent.WindowState <> FormWindowState.Minimized
-            Dim area As Rectangle
-            If usable Then
-                area = parent.Bounds
-            Else
-                area = If(Screen.PrimaryScreen IsNot Nothing, Screen.PrimaryScreen.WorkingArea, New Rectangle(0, 0, 800, 600))
-            End If
+            Dim usable As Boolean = parentForm.Visible AndAlso parentForm.WindowState <> FormWindowState.Minimized
+            Dim area As Rectangle = If(usable, parentForm.Bounds, Screen.PrimaryScreen.WorkingArea)
             f.Location = New Point(area.Left + (area.Width - f.Width) \ 2, area.Top + (area.Height - f.Height) \ 2)
             If usable Then
-                f.Show(parent)
+                f.Show(parentForm)
             Else
                 f.Show()
             End If
@@ -384,50 +243,23 @@ Namespace DevExpress.XtraSplashScreen
             Application.DoEvents()
         End Sub
 
-        Public Shared Sub CloseForm()
-            CloseForm(True)
-        End Sub
-
-        ''' <summary>
-        ''' Closes the open wait form. With none open it throws InvalidOperationException when
-        ''' asked to, else does nothing.
-        ''' </summary>
+        ''' <summary>Closes the open wait form; with none open it does nothing.</summary>
         Public Shared Sub CloseForm(throwExceptionIfAlreadyClosed As Boolean)
-            Dim m As SplashScreenManager = [Default]
-            If m Is Nothing Then
-                If throwExceptionIfAlreadyClosed Then Throw New InvalidOperationException("Splash Form has already been closed.")
-                Return
-            End If
-            m.CloseWaitForm()
-        End Sub
-
-        Public Shared Sub CloseForm(throwExceptionIfAlreadyClosed As Boolean, delay As Integer, parentForm As Form)
-            CloseForm(throwExceptionIfAlreadyClosed)
-        End Sub
-
-        ''' <summary>Closes this manager's wait form, if open.</summary>
-        Public Sub CloseWaitForm()
-            Dim f As WaitForm = _form
-            _form = Nothing
-            If _default Is Me Then _default = Nothing
-            If f IsNot Nothing AndAlso Not f.IsDisposed Then
-                f.Close()
-                f.Dispose()
-            End If
+            If _default Is Nothing Then Return
+            Dim f As WaitForm = _default._form
+            _default = Nothing
+            f.Close()
+            f.Dispose()
         End Sub
 
         Public Sub SetWaitFormCaption(caption As String)
-            Dim f As WaitForm = _form
-            If f Is Nothing OrElse f.IsDisposed Then Return
-            f.SetCaption(caption)
-            Repaint(f)
+            _form.SetCaption(caption)
+            Repaint(_form)
         End Sub
 
         Public Sub SetWaitFormDescription(description As String)
-            Dim f As WaitForm = _form
-            If f Is Nothing OrElse f.IsDisposed Then Return
-            f.SetDescription(description)
-            Repaint(f)
+            _form.SetDescription(description)
+            Repaint(_form)
         End Sub
 
         ''' <summary>Paints the form and its controls now, without running other queued events.</summary>
@@ -437,17 +269,6 @@ Namespace DevExpress.XtraSplashScreen
             For Each child As Control In c.Controls
                 Repaint(child)
             Next
-        End Sub
-
-        Public Sub SendCommand(cmd As [Enum], arg As Object)
-            Dim f As WaitForm = _form
-            If f Is Nothing OrElse f.IsDisposed Then Return
-            f.ProcessCommand(cmd, arg)
-        End Sub
-
-        Protected Overrides Sub Dispose(disposing As Boolean)
-            If disposing AndAlso _form IsNot Nothing Then CloseWaitForm()
-            MyBase.Dispose(disposing)
         End Sub
     End Class
 
