@@ -78,7 +78,7 @@ Partial Class ResultsForm
         'FirstColumn
         '
         Me.FirstColumn.Caption = "CODICE FISCALE"
-        Me.FirstColumn.FieldName = "CODICE_FISCALE_ST"
+        Me.FirstColumn.FieldName = "idArticolo"
         Me.FirstColumn.Name = "colCODFISCSTU"
         Me.FirstColumn.Visible = True
         Me.FirstColumn.VisibleIndex = 0
@@ -86,7 +86,7 @@ Partial Class ResultsForm
         'SecondColumn
         '
         Me.SecondColumn.Caption = "COGNOME"
-        Me.SecondColumn.FieldName = "COGNOME"
+        Me.SecondColumn.FieldName = "descrizione"
         Me.SecondColumn.Name = "colCOGNOME"
         Me.SecondColumn.Visible = True
         Me.SecondColumn.VisibleIndex = 1
@@ -94,7 +94,7 @@ Partial Class ResultsForm
         'ThirdColumn
         '
         Me.ThirdColumn.Caption = "NOME"
-        Me.ThirdColumn.FieldName = "NOME"
+        Me.ThirdColumn.FieldName = "punto_vendita"
         Me.ThirdColumn.Name = "colNOME"
         Me.ThirdColumn.Visible = True
         Me.ThirdColumn.VisibleIndex = 2
@@ -102,7 +102,7 @@ Partial Class ResultsForm
         'FourthColumn
         '
         Me.FourthColumn.Caption = "PROVINCIA"
-        Me.FourthColumn.FieldName = "PROVINCIA"
+        Me.FourthColumn.FieldName = "indirizzo"
         Me.FourthColumn.Name = "colPROVINCIA"
         Me.FourthColumn.Visible = True
         Me.FourthColumn.VisibleIndex = 3
@@ -110,7 +110,7 @@ Partial Class ResultsForm
         'FifthColumn
         '
         Me.FifthColumn.Caption = "VOTO DIPLOMA"
-        Me.FifthColumn.FieldName = "VOTO_DIPLOMA"
+        Me.FifthColumn.FieldName = "city"
         Me.FifthColumn.Name = "colVoti"
         Me.FifthColumn.Visible = True
         Me.FifthColumn.VisibleIndex = 4
@@ -122,9 +122,7 @@ Partial Class ResultsForm
         Me.AmountColumn.AppearanceCell.Options.UseTextOptions = True
         Me.AmountColumn.AppearanceCell.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
         Me.AmountColumn.Caption = "SCUOLA"
-        Me.AmountColumn.DisplayFormat.FormatString = "####-####"
-        Me.AmountColumn.DisplayFormat.FormatType = DevExpress.Utils.FormatType.Numeric
-        Me.AmountColumn.FieldName = "CODICE_MIUR_COMPLETO"
+        Me.AmountColumn.FieldName = "esi"
         Me.AmountColumn.Name = "colSCUOLA"
         Me.AmountColumn.Visible = True
         Me.AmountColumn.VisibleIndex = 5

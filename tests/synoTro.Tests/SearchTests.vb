@@ -37,4 +37,16 @@ Public Class SearchTests
             Assert.False(form.Visible)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TheResultsGridShowsEachRowsStock()
+        Dim rows As New List(Of clsRisultatoQueryEsi) From {
+            New clsRisultatoQueryEsi With {.idArticolo = "A1", .descrizione = "Maglia", .punto_vendita = "PV1", .indirizzo = "Via Roma 1", .city = "Milano", .esi = 4.5D},
+            New clsRisultatoQueryEsi With {.idArticolo = "A1", .descrizione = "Maglia", .punto_vendita = "PV2", .indirizzo = "Corso Italia 9", .city = "Torino", .esi = 2D}}
+        Using form As New ResultsForm(rows)
+            form.Show()
+            Dim shown = form.ResultsGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value)))
+            Assert.Equal({"A1|Maglia|PV1|Via Roma 1|Milano|4.5", "A1|Maglia|PV2|Corso Italia 9|Torino|2"}, shown)
+        End Using
+    End Sub
 End Class

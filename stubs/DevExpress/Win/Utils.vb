@@ -20,7 +20,6 @@ Namespace DevExpress.Utils
     End Enum
 
     Public Enum FormatType
-        Numeric = 1
         DateTime = 2
     End Enum
 

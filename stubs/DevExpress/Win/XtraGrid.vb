@@ -1,8 +1,8 @@
 ' Stand-in for DevExpress.XtraGrid (DevExpress WinForms, not to be had here): a GridControl on a
 ' read-only DataGridView that shows the columns its main GridView declares (visible ones, in
 ' VisibleIndex order, headed by Caption) filled from the rows of its DataSource (a list of
-' objects): each cell is the row's property named by the column's FieldName, passed through the
-' column's DisplayFormat; a field the row lacks shows blank.
+' objects): each cell is the row's property named by the column's FieldName; a field the row
+' lacks shows blank.
 Imports System.Collections
 Imports System.ComponentModel
 Imports DevExpress.Utils
@@ -56,18 +56,10 @@ Namespace DevExpress.XtraGrid
                 If value Is Nothing Then Return
                 For Each item As Object In CType(value, IEnumerable)
                     Dim props As PropertyDescriptorCollection = TypeDescriptor.GetProperties(item)
-                    Rows.Add(shown.Select(Function(c) CellText(props.Find(c.FieldName, True), item, c.DisplayFormat)).ToArray())
+                    Rows.Add(shown.Select(Function(c) CStr(props.Find(c.FieldName, True)?.GetValue(item))).ToArray())
                 Next
             End Set
         End Property
-
-        ''' <summary>The field's value in the column's format; blank when the row has no such field.</summary>
-        Private Shared Function CellText(field As PropertyDescriptor, item As Object, format As FormatInfo) As Object
-            Dim value As Object = field?.GetValue(item)
-            Dim f As IFormattable = TryCast(value, IFormattable)
-            If f IsNot Nothing Then Return f.ToString(format.FormatString, Nothing)
-            Return CStr(value)
-        End Function
     End Class
 
 End Namespace
@@ -114,7 +106,6 @@ Namespace DevExpress.XtraGrid.Columns
         Public Property FieldName As String
         Public Property Visible As Boolean
         Public Property VisibleIndex As Integer
-        Public ReadOnly Property DisplayFormat As New FormatInfo()
         Public ReadOnly Property AppearanceCell As New AppearanceObject()
     End Class
 
