@@ -31,6 +31,22 @@ Friend NotInheritable Class TestSupport
         Return mainForm
     End Function
 
+    ''' <summary>
+    ''' Runs the message loop until the cycle that a worker started has ended, with both workers
+    ''' idle and RetryTimer started again, or 30 s have passed. The timer is then stopped, so no
+    ''' tick of its own starts another cycle; whether it had been started again is returned.
+    ''' </summary>
+    Friend Shared Function AwaitCycleEnd(ByVal form As synoTro.frmMainMenu) As Boolean
+        Dim deadline As Date = Date.Now.AddSeconds(30)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop Until (form.RetryTimer.Enabled AndAlso Not form.SyncWorker.IsBusy AndAlso Not form.CountWorker.IsBusy) OrElse Date.Now > deadline
+        Dim restarted As Boolean = form.RetryTimer.Enabled
+        form.RetryTimer.Stop()
+        Return restarted
+    End Function
+
     Friend Shared Function LogText() As String
         Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
         Return String.Join("", Directory.GetFiles(folder, "*.log").Select(Function(f) ReadShared(f)))

@@ -13,6 +13,9 @@ Public Class UploadPassTests
         TestSupport.NewStore()
         Dim form As frmMainMenu = TestSupport.MainMenu()
         Using s As New Session()
+            ' The download pass that follows needs the store's company.
+            Dim company As New azi(s) With {.gid = Guid.NewGuid(), .siglaPV = "PV1"}
+            company.Save()
             Dim customer As New cliente(s) With {.gid = Guid.NewGuid(), .descrizione = "Rossi"}
             customer.Save()
             Dim article As New articolo(s) With {.gid = Guid.NewGuid(), .idArticolo = "A1"}
@@ -24,12 +27,43 @@ Public Class UploadPassTests
             Queue(s, article.gid, TableRecord.eTABELLA.articolo)
         End Using
 
-        TestSupport.CallPrivate(form, "ProcessSyncQueue")
+        form.SyncWorker.RunWorkerAsync()
+        TestSupport.AwaitCycleEnd(form)
 
         Using s As New Session(), left As New XPCollection(Of TableRecord)(s)
             Assert.Equal(New Integer() {1, 4}, left.Select(Function(r) r.Oid).ToArray())
         End Using
         ' The two sends that stay queued failed on the service's address and logged why.
         Assert.Contains("SqlException", TestSupport.LogText())
+    End Sub
+
+    ''' <summary>
+    ''' The automatic cycle: a tick starts the upload pass on SyncWorker, its completion starts the
+    ''' download pass on CountWorker, and that completion starts RetryTimer again.
+    ''' </summary>
+    <Fact>
+    Public Sub OneTickRunsTheUploadPassThenTheDownloadPassAndRestartsTheTimer()
+        TestSupport.NewStore()
+        Dim form As frmMainMenu = TestSupport.MainMenu()
+        Dim customer As Guid
+        Using s As New Session()
+            Dim company As New azi(s) With {.gid = Guid.NewGuid(), .siglaPV = "PV1"}
+            company.Save()
+            Dim client As New cliente(s) With {.gid = Guid.NewGuid(), .descrizione = "Rossi", .siglaPV = "PV1"}
+            client.Save()
+            customer = client.gid
+            Queue(s, customer, TableRecord.eTABELLA.cliente)
+            ' This article does not exist, so its entry is dropped.
+            Queue(s, Guid.NewGuid(), TableRecord.eTABELLA.articolo)
+        End Using
+
+        TestSupport.CallPrivate(form, "RetryTimer_Tick", Nothing, EventArgs.Empty)
+        Dim restarted As Boolean = TestSupport.AwaitCycleEnd(form)
+
+        Assert.StartsWith("Controllo effettuato il ", form.StatusLabel.Text)
+        Using s As New Session(), left As New XPCollection(Of TableRecord)(s)
+            Assert.Equal({customer}, left.Select(Function(r) r.gid).ToArray())
+        End Using
+        Assert.True(restarted)
     End Sub
 End Class
