@@ -69,10 +69,6 @@ Friend NotInheritable Class TestSupport
         End Try
     End Function
 
-    Friend Shared Function GetPrivate(ByVal target As Object, ByVal name As String) As Object
-        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
-    End Function
-
     ''' <summary>
     ''' Runs the action while every dialog it opens is answered: each new form's texts are
     ''' collected (its own, its controls' and its string fields, where a message box keeps its
