@@ -38,7 +38,7 @@ Public NotInheritable Class RegistrationForm
     ''' </summary>
     Public Sub SendRegistration()
         Try
-            Dim logger As AppLogger = If(AppConfig.mf() Is Nothing, Nothing, AppConfig.mf().GetLogger())
+            Dim logger As AppLogger = AppConfig.mf()?.GetLogger()
             If logger IsNot Nothing Then
                 logger.nx(report.GetReportText(), report.GetException())
             Else
