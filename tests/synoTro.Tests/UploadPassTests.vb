@@ -16,7 +16,7 @@ Public Class UploadPassTests
             ' The download pass that follows needs the store's company.
             Dim company As New azi(s) With {.gid = Guid.NewGuid(), .siglaPV = "PV1"}
             company.Save()
-            Dim customer As New cliente(s) With {.gid = Guid.NewGuid(), .descrizione = "Rossi"}
+            Dim customer As New cliente(s) With {.gid = Guid.NewGuid(), .descrizione = "Rossi", .siglaPV = "PV1"}
             customer.Save()
             Dim article As New articolo(s) With {.gid = Guid.NewGuid(), .idArticolo = "A1"}
             article.Save()
