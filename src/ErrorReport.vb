@@ -174,7 +174,7 @@ Public NotInheritable Class ErrorReport
         Dim HR As Integer = System.Runtime.InteropServices.Marshal.GetHRForException(_error)
         errMsg = _error.GetType().ToString() + " (0x" + HR.ToString("X") + "): " + _error.Message + Environment.NewLine + _error.StackTrace + Environment.NewLine
         Dim st As System.Diagnostics.StackTrace = New System.Diagnostics.StackTrace(_error, True)
-        Dim sfArray As System.Diagnostics.StackFrame() = st.GetFrames()
+        Dim sfArray As System.Diagnostics.StackFrame() = If(st.GetFrames(), New System.Diagnostics.StackFrame() {})
         For Each sf As System.Diagnostics.StackFrame In sfArray
             If sf.GetFileLineNumber() > 0 Then
                 errMsg += "Line " + CStr(sf.GetFileLineNumber()) + " in File=" + System.IO.Path.GetFileName(sf.GetFileName()) + Environment.NewLine

@@ -22,6 +22,8 @@ Public NotInheritable Class RegistrySettingsStore
         For Each inkvp As KeyValuePair(Of String, String) In entryPairs
             myKey.SetValue(inkvp.Key, inkvp.Value)
         Next
+        myKey.Close()
+        baseKey.Close()
     End Sub
 
     ''' <summary>
@@ -36,6 +38,7 @@ Public NotInheritable Class RegistrySettingsStore
         End If
 
         Dim myKey As RegistryKey = baseKey.OpenSubKey(subKey)
+        baseKey.Close()
         If myKey Is Nothing Then Return Nothing
 
         Dim result As New Dictionary(Of String, String)
@@ -45,6 +48,7 @@ Public NotInheritable Class RegistrySettingsStore
             ' meets no duplicates.
             result.Add(valueKey, CStr(myKey.GetValue(valueKey)))
         Next
+        myKey.Close()
 
         Return result
     End Function

@@ -144,6 +144,7 @@ Public Class RestClientBase
             End Try
 
             stream.Write(postData, 0, postData.Length)
+            stream.Close()
         End If
 
         Try
@@ -199,9 +200,8 @@ Public Class RestClientBase
         If in_blob_disp Is Nothing Then
             Return Nothing
         End If
-        Using ms As New MemoryStream(in_blob_disp)
-            Return Image.FromStream(ms)
-        End Using
+        ' The image reads its stream for as long as it lives, so the stream stays open.
+        Return Image.FromStream(New MemoryStream(in_blob_disp))
     End Function
 
     ' dati stringa base

@@ -18,6 +18,6 @@ Public NotInheritable Class ResultsForm
     End Sub
 
     Private Sub OkButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OkButton.Click
-        Me.DialogResult = DialogResult.OK
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 End Class

@@ -119,8 +119,7 @@ Public NotInheritable Class SqlSettingsReader
         Dim dummy As Object = New Object()
         Dim raw As Object = ReadSettingValue(key, dummy)
         If raw Is Nothing Then
-            ' A missing key yields Guid.Empty; defaultValue is not used here.
-            Return Guid.Empty
+            Return defaultValue
         Else
             Dim encoding As New UTF8Encoding()
             ' The Guid is stored as UTF-8 text, not as its 16 raw bytes, so the text must parse as

@@ -58,6 +58,7 @@ Public Class clsS_DebugMessage
             End Try
 
             dataStream.Write(byteArray, 0, byteArray.Length)
+            dataStream.Close()
             Dim responseText As String
             Try
                 Dim response As System.Net.HttpWebResponse

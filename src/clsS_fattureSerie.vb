@@ -66,6 +66,8 @@ Public Class clsS_fattureSerie
         If _costante <> Guid.Empty Then
             Dim costante As CALTEVEX.COM.dati.Costanti = s.GetObjectByKey(Of CALTEVEX.COM.dati.Costanti)(_costante)
             w.costante = costante
+        Else
+            w.costante = Nothing
         End If
 
         w.formato = _formato

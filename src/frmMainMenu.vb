@@ -35,6 +35,7 @@ Public Class frmMainMenu
   Private statusText As String = String.Empty
   Private searchForm As frmRicerca
   Private hotKeyHandle As IntPtr
+  Private flagFile As IO.FileStream
   ''' <summary>
   ''' Set while the settings page or a date-range resend is active. Both worker passes check it
   ''' first and return at once.
@@ -62,8 +63,8 @@ Public Class frmMainMenu
     Else
       ' The flag file is opened with DeleteOnClose, so the system removes it when its handle
       ' closes, including at process exit. While it exists, a second start takes the branch
-      ' above.
-      IO.File.Create(fileFlag, 10, IO.FileOptions.DeleteOnClose)
+      ' above. The field keeps the stream from being finalized, which would close it early.
+      flagFile = IO.File.Create(fileFlag, 10, IO.FileOptions.DeleteOnClose)
     End If
 
     AppConfig.mg(Me)
@@ -638,7 +639,7 @@ Public Class frmMainMenu
       Return False
     End Try
 
-    Return ror.portalResult = StringTable.aba(-890342865)
+    Return ror IsNot Nothing AndAlso ror.portalResult = StringTable.aba(-890342865)
   End Function
 
   Private Sub DownloadUpdates()
@@ -823,6 +824,7 @@ Public Class frmMainMenu
     Dim myTime As DateTime = Now
     Try
       myTime = GetServerDate()
+      If myTime = DateTime.MinValue Then myTime = Now
     Catch
       myTime = Now
     End Try

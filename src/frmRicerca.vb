@@ -26,7 +26,7 @@ Public Class frmRicerca
                         DevExpress.XtraEditors.XtraMessageBox.Show("Nessun articolo corrispondente al codice inserito, ripetere", "Errore di ricerca", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Exit Sub
                     Else
-                        articoloId = carrello.idArticolo?.gid
+                        articoloId = If(carrello.idArticolo?.gid, Guid.Empty)
                     End If
                 Else
                     articoloId = art.gid
@@ -98,8 +98,8 @@ Public Class frmRicerca
 
     Private Sub TxtBarcode_Validating(ByVal sender As Object, ByVal e As CancelEventArgs) Handles TxtBarcode.Validating
         ' EnterMoveNextControl makes Enter move focus out of the box, so pressing Enter starts the
-        ' search here.
-        Call ricercaBarcode()
+        ' search here. A mouse click on a button leaves the search to that button.
+        If Control.MouseButtons = MouseButtons.None Then Call ricercaBarcode()
     End Sub
 
     Private Sub BtnSearch_Click(sender As Object, e As EventArgs) Handles BtnSearch.Click

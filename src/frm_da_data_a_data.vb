@@ -50,11 +50,11 @@ Public Class frm_da_data_a_data
 
 
     ''' <summary>
-    ''' Load runs when the form is first shown, so any date assigned through daData or aData before
-    ''' ShowDialog is replaced by the current date and time.
+    ''' Load runs when the form is first shown; a date not assigned through daData or aData before
+    ''' ShowDialog starts at the current date and time.
     ''' </summary>
     Private Sub frm_da_data_a_data_Load(sender As Object, e As EventArgs) Handles Me.Load
-        dt_da.EditValue = Date.Now
-        dt_a.EditValue = Date.Now
+        If dt_da.EditValue Is Nothing Then dt_da.EditValue = Date.Now
+        If dt_a.EditValue Is Nothing Then dt_a.EditValue = Date.Now
     End Sub
 End Class

@@ -33,6 +33,9 @@ Public Class DateRangeTests
             form.aData = #12/11/2026 8:00:00 AM#
             Assert.Equal(#12/9/2026#, form.daData)
             Assert.Equal(#12/12/2026#.AddTicks(-1), form.aData)
+            ' Dates set before the dialog shows are kept.
+            form.Show()
+            Assert.Equal(#12/9/2026#, form.daData)
         End Using
     End Sub
 End Class

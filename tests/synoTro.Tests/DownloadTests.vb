@@ -72,6 +72,10 @@ Public Class DownloadTests
             doc.Save()
             JsonConvert.DeserializeObject(Of clsS_FidelityPunto)(pointJson).getXpoObject(s).Save()
             JsonConvert.DeserializeObject(Of clsS_DocRig)(rowJson).getXpoObject(s).Save()
+            ' The series is here already, linked to a constant that the incoming copy no longer has.
+            Dim constant As New Costanti(s) With {.gid = Guid.NewGuid()}
+            constant.Save()
+            Call New fattureSerie(s) With {.gid = JsonConvert.DeserializeObject(Of clsS_fattureSerie)(seriesJson).gid, .costante = constant}.Save()
             JsonConvert.DeserializeObject(Of clsS_fattureSerie)(seriesJson).getXpoObject(s).Save()
         End Using
         Using s As New Session(), points As New XPCollection(Of fidelityPunto)(s)
@@ -84,7 +88,9 @@ Public Class DownloadTests
             Dim row As docRig = Assert.Single(point.docTes.docRigs)
             Assert.Equal(2.5D, row.Qta)
             Assert.True(row.isp)
-            Assert.Equal("A", Assert.Single(New XPCollection(Of fattureSerie)(s)).serie)
+            Dim storedSeries As fattureSerie = Assert.Single(New XPCollection(Of fattureSerie)(s))
+            Assert.Equal("A", storedSeries.serie)
+            Assert.Null(storedSeries.costante)
         End Using
     End Sub
 

@@ -35,6 +35,10 @@ Public Class SettingsTests
         TestSupport.AnswerDialogs(Sub() form.Close())
         Assert.False(form.IsDisposed)
         Assert.True(form.Visible)
+        ' The start flag that tells a second start to hand over outlives a garbage collection.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Assert.True(IO.File.Exists(IO.Path.Combine(AppDataPaths.EnsureExportDirectory(), "ned.cloud")))
     End Sub
 
     <Fact>

@@ -35,6 +35,8 @@ Public Class UploadPassTests
         End Using
         ' The two sends that stay queued failed on the service's address and logged why.
         Assert.Contains("SqlException", TestSupport.LogText())
+        ' An empty reply is a failed send, not an error that ends the pass.
+        Assert.False(frmMainMenu.IsSuccessResult(""))
     End Sub
 
     ''' <summary>
