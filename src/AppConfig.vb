@@ -27,26 +27,26 @@ Friend NotInheritable Class AppConfig
     ''' The part of the start behind the licence step: the store database, then the main form.
     ''' </summary>
     Friend Shared Sub Run()
-        XpoDefault.ConnectionString = "XpoProvider=SQLite;" & mh().ADO_CNSTR()
+        XpoDefault.ConnectionString = "XpoProvider=SQLite;" & GetStoreConnection().ADO_CNSTR()
         SingleInstance.RunSingleInstance(New frmMainMenu())
     End Sub
 
-    Friend Shared Function mf() As frmMainMenu
+    Friend Shared Function GetMainForm() As frmMainMenu
         Return mainForm
     End Function
 
-    Friend Shared Sub mg(ByVal f As frmMainMenu)
+    Friend Shared Sub SetMainForm(ByVal f As frmMainMenu)
         mainForm = f
     End Sub
 
-    Friend Shared Function mh() As StoreConnection
+    Friend Shared Function GetStoreConnection() As StoreConnection
         Return New StoreConnection()
     End Function
 
     ''' <summary>
     ''' The company this device belongs to, from the store settings.
     ''' </summary>
-    Friend Shared Function mm() As Guid
+    Friend Shared Function GetCompanyId() As Guid
         Return SqlSettingsReader.ReadGuid("IDAzienda", Guid.Empty)
     End Function
 

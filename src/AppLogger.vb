@@ -20,40 +20,40 @@ Public NotInheritable Class AppLogger
         End SyncLock
     End Sub
 
-    Public Sub ns(ByVal text As String)
+    Public Sub Info(ByVal text As String)
         Write(New LogEntry(text))
     End Sub
-    Public Sub nu(ByVal text As String)
+    Public Sub Notice(ByVal text As String)
         Write(New LogEntry(text))
     End Sub
-    Public Sub nv(ByVal text As String)
+    Public Sub Warning(ByVal text As String)
         Write(New LogEntry(text))
     End Sub
-    Public Sub nw(ByVal text As String)
+    Public Sub Debug(ByVal text As String)
         Write(New LogEntry(text))
     End Sub
-    Public Sub nq(ByVal text As String)
+    Public Sub Trace(ByVal text As String)
         Write(New LogEntry(text))
     End Sub
 
     ''' <summary>
     ''' The text, then the whole exception when there is one.
     ''' </summary>
-    Public Sub nx(ByVal text As String, ByVal ex As Exception)
+    Public Sub LogException(ByVal text As String, ByVal ex As Exception)
         Write(New LogEntry(If(ex Is Nothing, text, text & Environment.NewLine & ex.ToString())))
     End Sub
 
     ''' <summary>
     ''' The number goes into the line's count column.
     ''' </summary>
-    Public Sub ny(ByVal text As String, ByVal n As Integer)
-        Write(New LogEntry(text, n))
+    Public Sub Log(ByVal text As String, ByVal count As Integer)
+        Write(New LogEntry(text, count))
     End Sub
 
     ''' <summary>
     ''' Closes the session's part of the log with a separator line.
     ''' </summary>
-    Public Sub np()
+    Public Sub EndSession()
         Write(New LogEntry(New String("-"c, 40)))
     End Sub
 

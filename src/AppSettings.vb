@@ -13,30 +13,30 @@ Friend NotInheritable Class AppSettings
     ''' <summary>
     ''' BalloonToggle: a balloon after each download pass.
     ''' </summary>
-    Friend Shared Function jj() As Boolean
+    Friend Shared Function GetShowBalloon() As Boolean
         Return Read("balloon")
     End Function
-    Friend Shared Sub jk(ByVal b As Boolean)
+    Friend Shared Sub SetShowBalloon(ByVal b As Boolean)
         Write("balloon", b)
     End Sub
 
     ''' <summary>
     ''' SkipCheckToggle: customers are sent whatever their siglaPV.
     ''' </summary>
-    Friend Shared Function jl() As Boolean
+    Friend Shared Function GetSkipCheck() As Boolean
         Return Read("skipCheck")
     End Function
-    Friend Shared Sub jm(ByVal b As Boolean)
+    Friend Shared Sub SetSkipCheck(ByVal b As Boolean)
         Write("skipCheck", b)
     End Sub
 
     ''' <summary>
     ''' StartMinimizedToggle: the form goes to the tray at the first pass.
     ''' </summary>
-    Friend Shared Function jn() As Boolean
+    Friend Shared Function GetStartMinimized() As Boolean
         Return Read("startMinimized")
     End Function
-    Friend Shared Sub jo(ByVal b As Boolean)
+    Friend Shared Sub SetStartMinimized(ByVal b As Boolean)
         Write("startMinimized", b)
     End Sub
 End Class

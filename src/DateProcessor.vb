@@ -9,7 +9,7 @@ Friend NotInheritable Class DateProcessor
     ''' <summary>
     ''' Documents, customers and points. With notify a message tells how many entries were queued.
     ''' </summary>
-    Friend Shared Function fk(ByVal since As Date, ByVal notify As Boolean) As Integer
+    Friend Shared Function QueueChangesSince(ByVal since As Date, ByVal notify As Boolean) As Integer
         Dim count As Integer
         Using s As New Session()
             count = Enqueue(Of docTes)(s, since, TableRecord.eTABELLA.docTes, Function(d) d.gid) +
@@ -25,7 +25,7 @@ Friend NotInheritable Class DateProcessor
     ''' <summary>
     ''' Documents only.
     ''' </summary>
-    Friend Shared Function fj(ByVal since As Date) As Integer
+    Friend Shared Function QueueDocumentsSince(ByVal since As Date) As Integer
         Using s As New Session()
             Return Enqueue(Of docTes)(s, since, TableRecord.eTABELLA.docTes, Function(d) d.gid)
         End Using
@@ -39,7 +39,7 @@ Friend NotInheritable Class DateProcessor
                 count += 1
             Next
         End Using
-        AppConfig.mf()?.GetLogger()?.ns(String.Format("{0}: {1} record accodati", table, count))
+        AppConfig.GetMainForm()?.GetLogger()?.Info(String.Format("{0}: {1} record accodati", table, count))
         Return count
     End Function
 End Class

@@ -9,8 +9,8 @@ Public NotInheritable Class DocumentBatchSender
     Friend Shared Sub SendDocumentsBetween(ByVal dataDa As Date, ByVal dataA As Date, ByRef sl As AppLogger)
         Dim errList As New List(Of String)
 
-        AppConfig.mf().ShowWaitForm()
-        AppConfig.mf().SetWaitCaption(StringTable.aba(-890341071))
+        AppConfig.GetMainForm().ShowWaitForm()
+        AppConfig.GetMainForm().SetWaitCaption(StringTable.aba(-890341071))
         Try
             Using xSessione As New Session
                 Using xp_docTes As New XPCollection(Of CALTEVEX.COM.dati.docTes)(xSessione)
@@ -25,30 +25,30 @@ Public NotInheritable Class DocumentBatchSender
 
                     For Each doc As CALTEVEX.COM.dati.docTes In xp_docTes
                         risp = String.Empty
-                        AppConfig.mf().GetLogger().ns(String.Format(StringTable.aba(-890340996), pos, totEle))
-                        AppConfig.mf().SetWaitDescription(StringTable.aba(-890340963) & pos & StringTable.aba(-890342521) & totEle)
+                        AppConfig.GetMainForm().GetLogger().Info(String.Format(StringTable.aba(-890340996), pos, totEle))
+                        AppConfig.GetMainForm().SetWaitDescription(StringTable.aba(-890340963) & pos & StringTable.aba(-890342521) & totEle)
                         ' pos is advanced before the send, so the progress shows the 1-based position
                         ' of the document now being sent.
                         pos = pos + 1
                         Dim sDoc As New synoTro.clsS_DocTes(doc)
                         Try
                             risp = sDoc.sendToServer
-                            sl.ns(StringTable.aba(-890340950) & risp)
+                            sl.Info(StringTable.aba(-890340950) & risp)
                         Catch ex As WebException
-                            sl.nx(StringTable.aba(-890340917), ex)
+                            sl.LogException(StringTable.aba(-890340917), ex)
                             errList.Add(String.Format(StringTable.aba(-890340909), doc.tipoDoc, doc.numDoc, doc.dataDoc))
                             ' Continue For skips the result check below, so a thrown failure is listed
                             ' only once.
                             Continue For
                         Catch ex As Exception
-                            sl.nx(StringTable.aba(-890340917), ex)
+                            sl.LogException(StringTable.aba(-890340917), ex)
                             errList.Add(String.Format(StringTable.aba(-890341369), doc.tipoDoc, doc.numDoc, doc.dataDoc))
                             Continue For
                         End Try
                         ' A call that returns without an exception but with a non-success answer still
                         ' counts as a failure.
                         If Not synoTro.frmMainMenu.IsSuccessResult(risp) Then
-                            sl.ny(StringTable.aba(-890340917), 100)
+                            sl.Log(StringTable.aba(-890340917), 100)
                             errList.Add(String.Format(StringTable.aba(-890341320), doc.tipoDoc, doc.numDoc, doc.dataDoc))
                         End If
 
@@ -56,7 +56,7 @@ Public NotInheritable Class DocumentBatchSender
                 End Using
             End Using
         Finally
-            AppConfig.mf().CloseWaitForm()
+            AppConfig.GetMainForm().CloseWaitForm()
         End Try
         If errList.Count > 0 Then
             DevExpress.XtraEditors.XtraMessageBox.Show(String.Format(StringTable.aba(-890341267), errList.Count), StringTable.aba(-890341248), MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -38,12 +38,12 @@ Public NotInheritable Class RegistrationForm
     ''' </summary>
     Public Sub SendRegistration()
         Try
-            Dim logger As AppLogger = AppConfig.mf()?.GetLogger()
+            Dim logger As AppLogger = AppConfig.GetMainForm()?.GetLogger()
             If logger IsNot Nothing Then
-                logger.nx(report.GetReportText(), report.GetException())
+                logger.LogException(report.GetReportText(), report.GetException())
             Else
                 Using own As New AppLogger()
-                    own.nx(report.GetReportText(), report.GetException())
+                    own.LogException(report.GetReportText(), report.GetException())
                 End Using
             End If
         Catch

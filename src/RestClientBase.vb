@@ -119,7 +119,7 @@ Public Class RestClientBase
         crypto_disp.key = Convert.FromBase64String(StringTable.aba(-890351562))
 
         ' carica la richiesta
-        Dim URIL_Req As String = "?q=" & UrlCodec.hh(crypto_disp.Codifica(qry))
+        Dim URIL_Req As String = "?q=" & UrlCodec.EscapeQuery(crypto_disp.Codifica(qry))
         Dim req As HttpWebRequest = CType(System.Net.WebRequest.Create(Me._baseUrl & URIL_Req), HttpWebRequest)
 
         ' modifica i timeout
@@ -136,10 +136,10 @@ Public Class RestClientBase
             Try
                 stream = req.GetRequestStream()
             Catch webEx As WebException
-                AppConfig.mf().GetLogger().nx(StringTable.aba(-890348098), webEx)
+                AppConfig.GetMainForm().GetLogger().LogException(StringTable.aba(-890348098), webEx)
                 Throw
             Catch ex As Exception
-                AppConfig.mf().GetLogger().nx(StringTable.aba(-890348098), ex)
+                AppConfig.GetMainForm().GetLogger().LogException(StringTable.aba(-890348098), ex)
                 Throw
             End Try
 
@@ -173,9 +173,9 @@ Public Class RestClientBase
             ew.SetExtraDetails(ew.GetExtraDetails() & String.Format(StringTable.aba(-890348461), Me._baseUrl))
             ew.ShowReportDialog()
             If String.IsNullOrWhiteSpace(returnValue) Then
-                AppConfig.mf().GetLogger().ny("Errore sviluppo chiamata Web API", 80)
+                AppConfig.GetMainForm().GetLogger().Log("Errore sviluppo chiamata Web API", 80)
             Else
-                AppConfig.mf().GetLogger().ny("Errore sviluppo chiamata Web API: " & returnValue, 80)
+                AppConfig.GetMainForm().GetLogger().Log("Errore sviluppo chiamata Web API: " & returnValue, 80)
             End If
 
             Return returnValue

@@ -6,7 +6,7 @@ Public Class ServerTime
 
     Public Property dateTime As Long
 
-    Friend Function ib() As String
+    Friend Function RequestTime() As String
         _rootUrl = "/s_serverTime"
         _httpMethod = Net.WebRequestMethods.Http.Get
         _baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl

@@ -8,7 +8,7 @@ Public NotInheritable Class SqlSettingsReader
     ''' row, and Nothing is returned only when no row matches.
     ''' </summary>
     Friend Shared Function ReadSettingValue(ByVal key As String, ByRef value As Object) As Object
-        Using conn As New SqlConnection(AppConfig.mh().ADO_CNSTR())
+        Using conn As New SqlConnection(AppConfig.GetStoreConnection().ADO_CNSTR())
             conn.Open()
             Using cmd As New SqlCommand(StringTable.aba(-890353744))
                 cmd.Connection = conn
@@ -30,7 +30,7 @@ Public NotInheritable Class SqlSettingsReader
     ''' Works like ReadSettingValue, but the row must match both the key and the Guid.
     ''' </summary>
     Friend Shared Function ReadSettingValueByGuid(ByVal key As String, ByRef value As Object, ByVal id As Guid) As Object
-        Using conn As New SqlConnection(AppConfig.mh().ADO_CNSTR())
+        Using conn As New SqlConnection(AppConfig.GetStoreConnection().ADO_CNSTR())
             conn.Open()
             Using cmd As New SqlCommand(StringTable.aba(-890354161))
                 cmd.Connection = conn

@@ -3,21 +3,21 @@ Namespace Global
         ''' <summary>
         ''' The first moment of the day of d: 00:00:00.
         ''' </summary>
-        Friend Shared Function hb(ByVal d As Date) As Date
+        Friend Shared Function StartOfDay(ByVal d As Date) As Date
             Return d.Date
         End Function
 
         ''' <summary>
         ''' The last moment of the day of d, one tick before the next midnight.
         ''' </summary>
-        Friend Shared Function hc(ByVal d As Date) As Date
+        Friend Shared Function EndOfDay(ByVal d As Date) As Date
             Return d.Date.AddDays(1).AddTicks(-1)
         End Function
 
         ''' <summary>
         ''' Escapes text for the value of the ?q= query.
         ''' </summary>
-        Friend Shared Function hh(ByVal s As String) As String
+        Friend Shared Function EscapeQuery(ByVal s As String) As String
             Return Uri.EscapeDataString(s)
         End Function
     End Class

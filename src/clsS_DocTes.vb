@@ -97,7 +97,7 @@ Public Class clsS_DocTes
         _piFedeltà = New List(Of clsS_FidelityPunto)
         For Each p As CALTEVEX.COM.dati.fidelityPunto In w.fidelityPuntoes
             If IsNothing(p.cliente) Then
-                AppConfig.mf().GetLogger().nx("p.cliente = nothing " & _gid.ToString(), Nothing)
+                AppConfig.GetMainForm().GetLogger().LogException("p.cliente = nothing " & _gid.ToString(), Nothing)
             Else
                 _piFedeltà.Add(New clsS_FidelityPunto(p))
             End If

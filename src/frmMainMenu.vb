@@ -67,7 +67,7 @@ Public Class frmMainMenu
       flagFile = IO.File.Create(fileFlag, 10, IO.FileOptions.DeleteOnClose)
     End If
 
-    AppConfig.mg(Me)
+    AppConfig.SetMainForm(Me)
 
     logger = New AppLogger
   End Sub
@@ -112,8 +112,8 @@ Public Class frmMainMenu
   Private Sub frmMainMenu_Shown(sender As Object, e As EventArgs) Handles Me.Shown
     Dim message As String = String.Empty
     If Not CheckAzienda(message) Then
-      logger.nv(StringTable.aba(-890361633))
-      logger.ns(message)
+      logger.Warning(StringTable.aba(-890361633))
+      logger.Info(message)
       VersionLabel.Text = String.Format(StringTable.aba(-890361078), StringTable.aba(-890340446), message)
       StatusLabel.Text = String.Empty
       DevExpress.XtraEditors.XtraMessageBox.Show(String.Format(StringTable.aba(-890361050), StringTable.aba(-890340446), message), StringTable.aba(-890360872), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -121,7 +121,7 @@ Public Class frmMainMenu
     End If
 
     StartTimer.Start()
-    logger.ns(StringTable.aba(-890360836))
+    logger.Info(StringTable.aba(-890360836))
   End Sub
 
   ''' <summary>
@@ -135,7 +135,7 @@ Public Class frmMainMenu
       StartTimer.Stop()
       If Not RetryTimer.Enabled Then
         RetryTimer.Enabled = True
-        logger.ns(StringTable.aba(-890361273))
+        logger.Info(StringTable.aba(-890361273))
       End If
     Else
       Me.ShowInTaskbar = True
@@ -201,7 +201,7 @@ Public Class frmMainMenu
       e.Cancel = True
       Me.WindowState = FormWindowState.Minimized
     Else
-      logger.np()
+      logger.EndSession()
       logger.Dispose()
       logger = Nothing
     End If
@@ -261,12 +261,12 @@ Public Class frmMainMenu
       bReturn = False
     End If
 
-    If AppConfig.mm() = Guid.Empty Then
+    If AppConfig.GetCompanyId() = Guid.Empty Then
       strbldInfoAziende.AppendLine("IDAzienda vuoto, settaggio dispositivo non é corretto.")
       bReturn = False
     Else
       Using s As New Session()
-        Dim company As azi = s.GetObjectByKey(Of azi)(AppConfig.mm())
+        Dim company As azi = s.GetObjectByKey(Of azi)(AppConfig.GetCompanyId())
 
         If company IsNot Nothing Then
           If String.IsNullOrWhiteSpace(company.siglaPV) Then
@@ -334,29 +334,29 @@ Public Class frmMainMenu
   ''' </summary>
   Private Sub ProcessSyncQueue()
     If syncPaused Then
-      logger.ny(StringTable.aba(-890361236), 100)
+      logger.Log(StringTable.aba(-890361236), 100)
       Exit Sub
     End If
 
-    logger.ns(StringTable.aba(-890361204))
+    logger.Info(StringTable.aba(-890361204))
 
     Using s As New Session()
       Using queue As New XPCollection(Of TableRecord)(s)
         queue.Sorting.Add(New DevExpress.Xpo.SortProperty(StringTable.aba(-890361174), DevExpress.Xpo.DB.SortingDirection.Ascending))
         Dim processed As New List(Of RecordKey)
         Dim toDelete As New List(Of Integer)
-        logger.nu(StringTable.aba(-890361184) & CStr(queue.Count))
+        logger.Notice(StringTable.aba(-890361184) & CStr(queue.Count))
         Dim total As Integer = queue.Count
         Dim index As Integer = 0
 
         For Each item As TableRecord In queue
           index = index + 1
           SyncWorker.ReportProgress(1, String.Format(StringTable.aba(-890361147), index, total))
-          logger.ns(String.Format(StringTable.aba(-890361108), index, total))
+          logger.Info(String.Format(StringTable.aba(-890361108), index, total))
 
           Dim key As New RecordKey(item)
           If processed.Contains(key) Then
-            logger.nu(String.Format(StringTable.aba(-890358523), key.GetObjectId(), CType(key.GetTableId(), TableRecord.eTABELLA)))
+            logger.Notice(String.Format(StringTable.aba(-890358523), key.GetObjectId(), CType(key.GetTableId(), TableRecord.eTABELLA)))
             toDelete.Add(item.Oid)
           Else
             Dim sent As Boolean = False
@@ -392,7 +392,7 @@ Public Class frmMainMenu
           Try
             record.Delete()
           Catch ex As Exception
-            GetLogger().nx(StringTable.aba(-890358420), ex)
+            GetLogger().LogException(StringTable.aba(-890358420), ex)
           End Try
         Next
       End Using
@@ -406,11 +406,11 @@ Public Class frmMainMenu
   ''' cache.
   ''' </summary>
   Private Function SendDocument(ByVal id As Guid) As Boolean
-    logger.ns(StringTable.aba(-890358397))
+    logger.Info(StringTable.aba(-890358397))
     Using s As New Session()
       Dim doc As docTes = s.GetObjectByKey(Of docTes)(id, True)
       If doc Is Nothing Then
-        logger.nv(StringTable.aba(-890358364) & id.ToString())
+        logger.Warning(StringTable.aba(-890358364) & id.ToString())
         Dim report As New ErrorReport(StringTable.aba(-890358330), Nothing, StringTable.aba(-890358294))
         report.SetExtraDetails(StringTable.aba(-890358779) & id.ToString())
         report.ShowReportDialog()
@@ -418,25 +418,25 @@ Public Class frmMainMenu
       End If
 
       If doc.idCliente IsNot Nothing Then
-        logger.ns(String.Format(StringTable.aba(-890358763), doc.numDoc, doc.idCliente.RagioneSociale, doc.dataDoc))
+        logger.Info(String.Format(StringTable.aba(-890358763), doc.numDoc, doc.idCliente.RagioneSociale, doc.dataDoc))
       Else
-        logger.ns(String.Format(StringTable.aba(-890358763), doc.numDoc, StringTable.aba(-890358713), doc.dataDoc))
+        logger.Info(String.Format(StringTable.aba(-890358763), doc.numDoc, StringTable.aba(-890358713), doc.dataDoc))
       End If
 
       Dim response As String
       Dim request As New clsS_DocTes(doc)
       Try
         response = request.sendToServer()
-        logger.ns(StringTable.aba(-890358704) & response)
+        logger.Info(StringTable.aba(-890358704) & response)
       Catch ex As Net.WebException
         CloseWaitForm()
-        logger.nx(StringTable.aba(-890340917), ex)
+        logger.LogException(StringTable.aba(-890340917), ex)
         SyncWorker.ReportProgress(-9, StringTable.aba(-890358665))
         Dim report As New ErrorReport(StringTable.aba(-890358594), ex, StringTable.aba(-890358563))
         report.ShowReportDialog()
         Return False
       Catch ex As Exception
-        logger.nx(StringTable.aba(-890340917), ex)
+        logger.LogException(StringTable.aba(-890340917), ex)
         Dim report As New ErrorReport(StringTable.aba(-890357910), ex, StringTable.aba(-890357880))
         report.ShowReportDialog()
         Return False
@@ -447,22 +447,22 @@ Public Class frmMainMenu
   End Function
 
   Private Function SendAuthenticatedRequest(ByRef record As TableRecord) As Boolean
-    logger.ns(String.Format(StringTable.aba(-890357820), record.gid))
+    logger.Info(String.Format(StringTable.aba(-890357820), record.gid))
     Using s As New Session()
       Dim client As New AuthenticatedRequestClient()
       Dim response As String
       Try
         response = client.BuildAuthenticatedRequest(record.gid.ToString())
-        logger.ns(StringTable.aba(-890358704) & response)
+        logger.Info(StringTable.aba(-890358704) & response)
       Catch ex As Net.WebException
         CloseWaitForm()
-        logger.nx(StringTable.aba(-890358258), ex)
+        logger.LogException(StringTable.aba(-890358258), ex)
         SyncWorker.ReportProgress(-9, StringTable.aba(-890358665))
         Dim report As New ErrorReport(StringTable.aba(-890358594), ex, StringTable.aba(-890358563))
         report.ShowReportDialog()
         Return False
       Catch ex As Exception
-        logger.nx(StringTable.aba(-890358258), ex)
+        logger.LogException(StringTable.aba(-890358258), ex)
         Dim report As New ErrorReport(StringTable.aba(-890357910), ex, StringTable.aba(-890357880))
         report.ShowReportDialog()
         Return False
@@ -477,7 +477,7 @@ Public Class frmMainMenu
   ''' choose which report to show. Both paths return True and drop the entry.
   ''' </summary>
   Private Function SendFidelityPoint(ByVal id As Guid) As Boolean
-    logger.ns(StringTable.aba(-890358255))
+    logger.Info(StringTable.aba(-890358255))
     Using s As New Session()
       Dim response As String
       Dim point As fidelityPunto = s.GetObjectByKey(Of fidelityPunto)(id)
@@ -485,14 +485,14 @@ Public Class frmMainMenu
         Using deleted As New XPCollection(Of fidelityPunto)(s, New DevExpress.Data.Filtering.BinaryOperator("gid", id))
           deleted.SelectDeleted = True
           If deleted.Count = 1 AndAlso deleted(0).GetMemberValue(StringTable.aba(-890358204)) IsNot Nothing Then
-            logger.nv(StringTable.aba(-890358185) & id.ToString())
+            logger.Warning(StringTable.aba(-890358185) & id.ToString())
             Dim report As New ErrorReport(StringTable.aba(-890358153), Nothing, StringTable.aba(-890358119))
             report.SetExtraDetails(StringTable.aba(-890358066) & id.ToString())
             report.ShowReportDialog()
             Return True
           End If
 
-          logger.nv(StringTable.aba(-890358052) & id.ToString())
+          logger.Warning(StringTable.aba(-890358052) & id.ToString())
           Dim missing As New ErrorReport(StringTable.aba(-890358022), Nothing, StringTable.aba(-890359526))
           missing.SetExtraDetails(StringTable.aba(-890358066) & id.ToString())
           missing.ShowReportDialog()
@@ -503,16 +503,16 @@ Public Class frmMainMenu
       Dim request As New clsS_FidelityPunto(point)
       Try
         response = request.sendToServer()
-        logger.nu(StringTable.aba(-890358704) & response)
+        logger.Notice(StringTable.aba(-890358704) & response)
       Catch ex As Net.WebException
         CloseWaitForm()
-        logger.nx(StringTable.aba(-890359503), ex)
+        logger.LogException(StringTable.aba(-890359503), ex)
         SyncWorker.ReportProgress(-9, StringTable.aba(-890359464))
         Dim report As New ErrorReport(StringTable.aba(-890358594), ex, StringTable.aba(-890358563))
         report.ShowReportDialog()
         Return False
       Catch ex As Exception
-        logger.nx(StringTable.aba(-890359378), ex)
+        logger.LogException(StringTable.aba(-890359378), ex)
         Dim report As New ErrorReport(StringTable.aba(-890357910), ex, StringTable.aba(-890359367))
         report.ShowReportDialog()
         Return False
@@ -527,11 +527,11 @@ Public Class frmMainMenu
   ''' and is reported on every pass.
   ''' </summary>
   Private Function SendClient(ByVal id As Guid) As Boolean
-    logger.ns(StringTable.aba(-890359798))
+    logger.Info(StringTable.aba(-890359798))
     Using s As New Session()
       Dim customer As cliente = s.GetObjectByKey(Of cliente)(id)
       If customer Is Nothing Then
-        logger.nv(StringTable.aba(-890359791) & id.ToString())
+        logger.Warning(StringTable.aba(-890359791) & id.ToString())
         Dim report As New ErrorReport(StringTable.aba(-890359755), Nothing, StringTable.aba(-890359717))
         report.SetExtraDetails(StringTable.aba(-890359692) & id.ToString())
         report.ShowReportDialog()
@@ -544,17 +544,17 @@ Public Class frmMainMenu
         Return True
       End If
 
-      ' AppSettings.jl() is the SkipCheckToggle value. When it is off, a customer whose siglaPV
+      ' AppSettings.GetSkipCheck() is the SkipCheckToggle value. When it is off, a customer whose siglaPV
       ' differs from the company's is dropped unsent. A missing company or a blank siglaPV is
       ' only logged, and the customer is still sent.
-      If Not AppSettings.jl() Then
+      If Not AppSettings.GetSkipCheck() Then
         Dim company As azi = LoadCompany(s)
         If company Is Nothing Then
-          GetLogger().nv(StringTable.aba(-890359680))
+          GetLogger().Warning(StringTable.aba(-890359680))
         ElseIf String.IsNullOrWhiteSpace(company.siglaPV) Then
-          GetLogger().nv(StringTable.aba(-890359618))
+          GetLogger().Warning(StringTable.aba(-890359618))
         ElseIf customer.siglaPV <> company.siglaPV Then
-          GetLogger().ns(String.Format(StringTable.aba(-890359569), company.siglaPV, customer.siglaPV))
+          GetLogger().Info(String.Format(StringTable.aba(-890359569), company.siglaPV, customer.siglaPV))
           Return True
         End If
       End If
@@ -563,16 +563,16 @@ Public Class frmMainMenu
       Dim request As New clsS_Cliente(customer)
       Try
         response = request.sendToServer()
-        logger.nu(StringTable.aba(-890358704) & response)
+        logger.Notice(StringTable.aba(-890358704) & response)
       Catch ex As Net.WebException
         CloseWaitForm()
-        logger.nx(StringTable.aba(-890358983), ex)
+        logger.LogException(StringTable.aba(-890358983), ex)
         SyncWorker.ReportProgress(-9, StringTable.aba(-890359464))
         Dim report As New ErrorReport(StringTable.aba(-890358594), ex, StringTable.aba(-890358563))
         report.ShowReportDialog()
         Return False
       Catch ex As Exception
-        logger.nx(StringTable.aba(-890358975), ex)
+        logger.LogException(StringTable.aba(-890358975), ex)
         Dim report As New ErrorReport(StringTable.aba(-890357910), ex, StringTable.aba(-890358935))
         report.ShowReportDialog()
         Return False
@@ -586,11 +586,11 @@ Public Class frmMainMenu
   ''' A missing article returns True and its entry is dropped.
   ''' </summary>
   Private Function SendArticle(ByVal id As Guid) As Boolean
-    logger.ns(StringTable.aba(-890358880))
+    logger.Info(StringTable.aba(-890358880))
     Using s As New Session()
       Dim item As articolo = s.GetObjectByKey(Of articolo)(id, True)
       If item Is Nothing Then
-        logger.nv(StringTable.aba(-890358819) & id.ToString())
+        logger.Warning(StringTable.aba(-890358819) & id.ToString())
         Dim report As New ErrorReport(StringTable.aba(-890358786), Nothing, StringTable.aba(-890359291))
         report.SetExtraDetails(StringTable.aba(-890359234) & id.ToString())
         report.ShowReportDialog()
@@ -601,16 +601,16 @@ Public Class frmMainMenu
       Dim request As New clsS_Articolo_updateStock(item)
       Try
         response = request.sendToServer()
-        logger.nu(StringTable.aba(-890358704) & response)
+        logger.Notice(StringTable.aba(-890358704) & response)
       Catch ex As Net.WebException
         CloseWaitForm()
-        logger.nx(StringTable.aba(-890359221), ex)
+        logger.LogException(StringTable.aba(-890359221), ex)
         SyncWorker.ReportProgress(-9, StringTable.aba(-890359464))
         Dim report As New ErrorReport(StringTable.aba(-890358594), ex, StringTable.aba(-890358563))
         report.ShowReportDialog()
         Return False
       Catch ex As Exception
-        logger.nx(StringTable.aba(-890359192), ex)
+        logger.LogException(StringTable.aba(-890359192), ex)
         Dim report As New ErrorReport(StringTable.aba(-890357910), ex, StringTable.aba(-890358935))
         report.ShowReportDialog()
         Return False
@@ -644,17 +644,17 @@ Public Class frmMainMenu
 
   Private Sub DownloadUpdates()
     If syncPaused Then
-      logger.ny(StringTable.aba(-890361236), 100)
+      logger.Log(StringTable.aba(-890361236), 100)
       Exit Sub
     End If
 
-    logger.ns(StringTable.aba(-890359159))
+    logger.Info(StringTable.aba(-890359159))
     Dim clients As Integer = ToggleTipologiaFeedback(True)
     Dim points As Integer = ToggleFidelityPunto(True)
     Try
-      logger.ns(String.Format(StringTable.aba(-890359123), clients, points))
+      logger.Info(String.Format(StringTable.aba(-890359123), clients, points))
     Catch
-      logger.ns(String.Format(StringTable.aba(-890359067)))
+      logger.Info(String.Format(StringTable.aba(-890359067)))
     End Try
   End Sub
 
@@ -665,17 +665,17 @@ Public Class frmMainMenu
   ''' </summary>
   Private Sub RetryTimer_Tick(sender As Object, e As EventArgs) Handles RetryTimer.Tick
     If SyncWorker.IsBusy Then
-      logger.nw(StringTable.aba(-890356464))
+      logger.Debug(StringTable.aba(-890356464))
       Exit Sub
     End If
 
     If CountWorker.IsBusy Then
-      logger.nw(StringTable.aba(-890356404))
+      logger.Debug(StringTable.aba(-890356404))
       Exit Sub
     End If
 
     RetryTimer.Stop()
-    logger.ns(StringTable.aba(-890356377))
+    logger.Info(StringTable.aba(-890356377))
     StatusLabel.Text = StringTable.aba(-890356352)
     SyncWorker.RunWorkerAsync()
   End Sub
@@ -698,7 +698,7 @@ Public Class frmMainMenu
 
     LabelRequisiti.Text = String.Format(StringTable.aba(-890356257), Date.Now)
     ScheduleRetry()
-    If AppSettings.jj() Then
+    If AppSettings.GetShowBalloon() Then
       TrayIcon.ShowBalloonTip(5000, StringTable.aba(-890356225), CStr(e.UserState), ToolTipIcon.Info)
     End If
   End Sub
@@ -717,7 +717,7 @@ Public Class frmMainMenu
 
     Dim result As DialogResult = DevExpress.XtraEditors.XtraMessageBox.Show(StringTable.aba(-890356689), StringTable.aba(-890356634), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
     If result = Windows.Forms.DialogResult.Yes Then
-      GetLogger().nv(StringTable.aba(-890356577))
+      GetLogger().Warning(StringTable.aba(-890356577))
       allowClose = True
       Me.Close()
       Application.Exit()
@@ -744,9 +744,9 @@ Public Class frmMainMenu
     syncPaused = True
 
     AutoSyncToggle.IsOn = StartupRegistration.IsStartupEnabled()
-    BalloonToggle.IsOn = AppSettings.jj()
-    SkipCheckToggle.IsOn = AppSettings.jl()
-    StartMinimizedToggle.IsOn = AppSettings.jn()
+    BalloonToggle.IsOn = AppSettings.GetShowBalloon()
+    SkipCheckToggle.IsOn = AppSettings.GetSkipCheck()
+    StartMinimizedToggle.IsOn = AppSettings.GetStartMinimized()
     XtraTabControl1.SelectedTabPage = SettingsTabPage
   End Sub
 
@@ -771,9 +771,9 @@ Public Class frmMainMenu
 
   Private Sub SaveSettingsButton_Click(sender As Object, e As EventArgs) Handles SaveSettingsButton.Click
     StartupRegistration.SetStartupEnabled(AutoSyncToggle.IsOn)
-    AppSettings.jk(BalloonToggle.IsOn)
-    AppSettings.jm(SkipCheckToggle.IsOn)
-    AppSettings.jo(StartMinimizedToggle.IsOn)
+    AppSettings.SetShowBalloon(BalloonToggle.IsOn)
+    AppSettings.SetSkipCheck(SkipCheckToggle.IsOn)
+    AppSettings.SetStartMinimized(StartMinimizedToggle.IsOn)
     BackToStart()
   End Sub
 
@@ -818,7 +818,7 @@ Public Class frmMainMenu
   ''' for again next time. The watermark moves only when the import returns 0 or more.
   ''' </summary>
   Private Function ToggleTipologiaFeedback(ByVal generaNotifica As Boolean) As Integer
-    logger.ns(StringTable.aba(-890355868))
+    logger.Info(StringTable.aba(-890355868))
     Dim vctNotaryQ As caltevex.com.DNSettings = SettingsProvider.GetSettings()
     Dim lastInsertTime As Date = vctNotaryQ.getValue(StringTable.aba(-890355831), DateAdd(DateInterval.Day, -20, Today), StringTable.aba(-890355809))
     Dim myTime As DateTime = Now
@@ -838,13 +838,13 @@ Public Class frmMainMenu
       If azienda IsNot Nothing Then
         siglaPV = azienda.siglaPV
       Else
-        logger.nv(StringTable.aba(-890355822))
+        logger.Warning(StringTable.aba(-890355822))
         Dim bd As New ErrorReport("Lo store non e' associato a nessuna azienda", Nothing, "Stiamo cercando di creare il legame, ci vorrà qualche secondo...")
         bd.ShowErrorDialog(True)
       End If
 
       If String.IsNullOrWhiteSpace(siglaPV) Then
-        GetLogger().nv(StringTable.aba(-890356223))
+        GetLogger().Warning(StringTable.aba(-890356223))
       End If
 
       Dim lngNotification As Integer = ImportClientsSince(lastInsertTime, generaNotifica)
@@ -870,13 +870,13 @@ Public Class frmMainMenu
 
     Dim str As String = String.Empty
     Try
-      str = serviceTime.ib()
+      str = serviceTime.RequestTime()
     Catch ex As Net.WebException
-      logger.nx(StringTable.aba(-890356145), ex)
+      logger.LogException(StringTable.aba(-890356145), ex)
       Return DateTime.MinValue
     Catch ex As Exception
       CloseWaitForm()
-      logger.nx(StringTable.aba(-890356115), ex)
+      logger.LogException(StringTable.aba(-890356115), ex)
       Return DateTime.MinValue
     End Try
 
@@ -884,15 +884,15 @@ Public Class frmMainMenu
     Try
       result = Newtonsoft.Json.JsonConvert.DeserializeObject(Of ServerTime)(str)
     Catch ex As Net.WebException
-      logger.nx(StringTable.aba(-890356094), ex)
+      logger.LogException(StringTable.aba(-890356094), ex)
       Return DateTime.MinValue
     Catch ex As Exception
-      logger.nx(StringTable.aba(-890356094), ex)
+      logger.LogException(StringTable.aba(-890356094), ex)
       Return DateTime.MinValue
     End Try
 
     If result Is Nothing Then
-      logger.nu(StringTable.aba(-890356020))
+      logger.Notice(StringTable.aba(-890356020))
       Return DateTime.MinValue
     End If
 
@@ -907,13 +907,13 @@ Public Class frmMainMenu
   ''' saved.
   ''' </summary>
   Private Function ImportClientsSince(ByVal startDate As Date, ByVal notify As Boolean) As Integer
-    logger.ns(String.Format(StringTable.aba(-890355985), startDate))
+    logger.Info(String.Format(StringTable.aba(-890355985), startDate))
     Dim importQ As New clsS_Clienti
     Dim jsonResponse As String = String.Empty
     Try
       jsonResponse = importQ.getByDate(startDate)
     Catch enex As Net.WebException
-      logger.nx(StringTable.aba(-890357475), enex)
+      logger.LogException(StringTable.aba(-890357475), enex)
       CloseWaitForm()
       CountWorker.ReportProgress(-9, StringTable.aba(-890357441))
 
@@ -922,7 +922,7 @@ Public Class frmMainMenu
       Return -10
     Catch ex As Exception
       CloseWaitForm()
-      logger.nx(StringTable.aba(-890357346), ex)
+      logger.LogException(StringTable.aba(-890357346), ex)
 
       Dim report As New ErrorReport(StringTable.aba(-890357341), ex, StringTable.aba(-890357310))
       report.ShowReportDialog()
@@ -933,13 +933,13 @@ Public Class frmMainMenu
     Try
       response = Newtonsoft.Json.JsonConvert.DeserializeObject(Of clsS_Clienti)(jsonResponse)
     Catch enex As Net.WebException
-      logger.nx(StringTable.aba(-890357475), enex)
+      logger.LogException(StringTable.aba(-890357475), enex)
 
       Dim report As New ErrorReport(StringTable.aba(-890357735), enex, StringTable.aba(-890357703))
       report.ShowReportDialog()
       Return -9
     Catch ex As Exception
-      logger.nx(StringTable.aba(-890357346), ex)
+      logger.LogException(StringTable.aba(-890357346), ex)
       CloseWaitForm()
       Dim report As New ErrorReport(StringTable.aba(-890357346), ex, StringTable.aba(-890357642))
       report.SetExtraDetails(jsonResponse)
@@ -949,7 +949,7 @@ Public Class frmMainMenu
     End Try
 
     If response Is Nothing Then
-      logger.nu(StringTable.aba(-890357557))
+      logger.Notice(StringTable.aba(-890357557))
       Return 0
     End If
 
@@ -959,11 +959,11 @@ Public Class frmMainMenu
 
       If qType = 0 Then
         CloseWaitForm()
-        logger.nu(StringTable.aba(-890357522))
+        logger.Notice(StringTable.aba(-890357522))
         Return 0
       End If
 
-      logger.ns(StringTable.aba(-890357536) & CStr(qType))
+      logger.Info(StringTable.aba(-890357536) & CStr(qType))
 
       ' index starts at 1 and grows only after a successful save, so index - 1 is the saved
       ' count. For example, 5 received with 1 failing gives index 5 and a return of 4.
@@ -971,7 +971,7 @@ Public Class frmMainMenu
 
       Dim q As New GuidBatchDto
       For Each alt As clsS_Cliente In response.clienti
-        logger.ns(String.Format(StringTable.aba(-890356986), index, qType))
+        logger.Info(String.Format(StringTable.aba(-890356986), index, qType))
 
         Try
           Dim xpoCliente As cliente = alt.getXpoObject(s)
@@ -984,21 +984,21 @@ Public Class frmMainMenu
             ' does not undo the save.
             s.ExecuteNonQuery("insert into rTblQ(gid,tbl) values (@gid,@tbl)", New String() {"gid", "tbl"}, New Object() {xpoCliente.gid, CShort(TableRecord.eTABELLA.cliente)})
           Catch ex As Exception
-            GetLogger().nx(StringTable.aba(-890356894), ex)
+            GetLogger().LogException(StringTable.aba(-890356894), ex)
           End Try
 
           index = index + 1
 
         Catch ex As Exception
 
-          logger.nx(StringTable.aba(-890356802), ex)
+          logger.LogException(StringTable.aba(-890356802), ex)
 
           Dim report As New ErrorReport(StringTable.aba(-890356783), ex, StringTable.aba(-890342477))
           report.ShowReportDialog()
 
           Continue For
         End Try
-        logger.nu(StringTable.aba(-890357234) & CStr(alt.idCliente))
+        logger.Notice(StringTable.aba(-890357234) & CStr(alt.idCliente))
       Next
       ' A positive progress value sends CountWorker_ProgressChanged down its success branch.
       CountWorker.ReportProgress(index, CStr(index - 1) & StringTable.aba(-890357226))
@@ -1012,7 +1012,7 @@ Public Class frmMainMenu
   ''' local point it starts from the fixed early date, which means the whole history.
   ''' </summary>
   Private Function ToggleFidelityPunto(ByVal generaNotifica As Boolean) As Integer
-    logger.ns(StringTable.aba(-890357192))
+    logger.Info(StringTable.aba(-890357192))
     Using s As New Session
       Dim azienda As azi = LoadCompany(s)
 
@@ -1020,7 +1020,7 @@ Public Class frmMainMenu
       If azienda IsNot Nothing Then
         siglaPV = azienda.siglaPV
       Else
-        logger.nv(StringTable.aba(-890355822))
+        logger.Warning(StringTable.aba(-890355822))
         Dim bd As New ErrorReport("Lo store non e' associato a nessuna azienda", Nothing, "Stiamo cercando di creare il legame, ci vorrà qualche secondo...")
         bd.ShowErrorDialog(True)
       End If
@@ -1030,11 +1030,11 @@ Public Class frmMainMenu
         xpCollPunto.TopReturnedObjects = 1
         xpCollPunto.Sorting.Add(New DevExpress.Xpo.SortProperty("dataCreazione", DevExpress.Xpo.DB.SortingDirection.Descending))
         If xpCollPunto.Count > 0 Then
-          logger.ns(String.Format(StringTable.aba(-890357148), xpCollPunto(0).dataUltimaModifica))
+          logger.Info(String.Format(StringTable.aba(-890357148), xpCollPunto(0).dataUltimaModifica))
           Return ImportFidelityPointsSince(xpCollPunto(0).dataCreazione, generaNotifica)
         End If
 
-        logger.nu(StringTable.aba(-890357119))
+        logger.Notice(StringTable.aba(-890357119))
         Return ImportFidelityPointsSince(New Date(2000, 1, 1), generaNotifica)
       Finally
         xpCollPunto.Dispose()
@@ -1047,14 +1047,14 @@ Public Class frmMainMenu
   ''' using the same index - 1 count as ImportClientsSince.
   ''' </summary>
   Private Function ImportFidelityPointsSince(ByVal myStartTime As Date, ByVal notify As Boolean) As Integer
-    logger.ns(String.Format(StringTable.aba(-890357054), myStartTime))
+    logger.Info(String.Format(StringTable.aba(-890357054), myStartTime))
     Dim requestPunti As New clsS_FidelityPunti
     Dim jsonPunti As String = String.Empty
 
     Try
       jsonPunti = requestPunti.getByDate(myStartTime)
     Catch ex As Exception
-      logger.nx(StringTable.aba(-890357001), ex)
+      logger.LogException(StringTable.aba(-890357001), ex)
       CloseWaitForm()
       Dim report As New ErrorReport(StringTable.aba(-890357341), ex, StringTable.aba(-890357310))
       report.ShowReportDialog()
@@ -1065,7 +1065,7 @@ Public Class frmMainMenu
     Try
       responsePunti = Newtonsoft.Json.JsonConvert.DeserializeObject(Of clsS_FidelityPunti)(jsonPunti)
     Catch ex As Exception
-      logger.nx(StringTable.aba(-890370789), ex)
+      logger.LogException(StringTable.aba(-890370789), ex)
       CloseWaitForm()
       Dim report As New ErrorReport(StringTable.aba(-890370754), ex, StringTable.aba(-890357642))
       report.SetExtraDetails(jsonPunti)
@@ -1074,7 +1074,7 @@ Public Class frmMainMenu
     End Try
 
     If responsePunti Is Nothing Then
-      logger.nu(StringTable.aba(-890370748))
+      logger.Notice(StringTable.aba(-890370748))
       Return 0
     End If
 
@@ -1084,11 +1084,11 @@ Public Class frmMainMenu
 
       If qType = 0 Then
         CloseWaitForm()
-        logger.nu(StringTable.aba(-890357522))
+        logger.Notice(StringTable.aba(-890357522))
         Return 0
       End If
 
-      logger.ns(StringTable.aba(-890370707) & CStr(qType))
+      logger.Info(StringTable.aba(-890370707) & CStr(qType))
 
       Dim index As Integer = 1
 
@@ -1096,7 +1096,7 @@ Public Class frmMainMenu
       For Each point As clsS_FidelityPunto In responsePunti.punti
         SetWaitDescription(String.Format(StringTable.aba(-890370699), index, qType))
 
-        logger.ns(String.Format(StringTable.aba(-890370642), index, qType))
+        logger.Info(String.Format(StringTable.aba(-890370642), index, qType))
         Try
           Dim xpoPunto As fidelityPunto = point.getXpoObject(s)
           xpoPunto.Save()
@@ -1108,14 +1108,14 @@ Public Class frmMainMenu
           Try
             s.ExecuteNonQuery("insert into rTblQ(gid,tbl) values (@gid,@tbl)", New String() {"gid", "tbl"}, New Object() {xpoPunto.gid, CShort(TableRecord.eTABELLA.fidelityPunto)})
           Catch ex As Exception
-            GetLogger().nx("non sono riuscito a scrivere l'id nella coda dove gli altri pc prelevano le informazioni", ex)
+            GetLogger().LogException("non sono riuscito a scrivere l'id nella coda dove gli altri pc prelevano le informazioni", ex)
           End Try
 
           index = index + 1
 
         Catch ex As Exception
 
-          logger.nx(StringTable.aba(-890371072), ex)
+          logger.LogException(StringTable.aba(-890371072), ex)
 
           Dim report As New ErrorReport(StringTable.aba(-890370995), ex, StringTable.aba(-890342477))
           report.ShowReportDialog()
@@ -1131,11 +1131,11 @@ Public Class frmMainMenu
             Dim bm As New ErrorReport(StringTable.aba(-890370972), Nothing, StringTable.aba(-890370922))
             bm.SetExtraDetails(sx)
             bm.ShowReportDialog()
-            GetLogger().nv(StringTable.aba(-890370883) & sx)
+            GetLogger().Warning(StringTable.aba(-890370883) & sx)
           End If
         End If
       Catch ex As Exception
-        GetLogger().nx(StringTable.aba(-890370836), ex)
+        GetLogger().LogException(StringTable.aba(-890370836), ex)
       End Try
 
       Return index - 1
@@ -1203,7 +1203,7 @@ Public Class frmMainMenu
 
     ' StartMinimizedToggle setting. Minimizing runs frmMainMenu_Resize and enables RetryTimer;
     ' its ticks skip while SyncWorker is busy.
-    If AppSettings.jn() Then
+    If AppSettings.GetStartMinimized() Then
       Me.WindowState = FormWindowState.Minimized
     End If
     SyncWorker.RunWorkerAsync()
@@ -1217,10 +1217,10 @@ Public Class frmMainMenu
     Try
       RetryTimer.Enabled = False
       If DevExpress.XtraEditors.XtraMessageBox.Show("Questa operazione va fatta una volta sola per dispositivo, sei sicuro di continuare?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-        DateProcessor.fk(CDate(ReferenceDateEdit.EditValue), False)
+        DateProcessor.QueueChangesSince(CDate(ReferenceDateEdit.EditValue), False)
         Exit Sub
       End If
-      DateProcessor.fj(CDate(ReferenceDateEdit.EditValue))
+      DateProcessor.QueueDocumentsSince(CDate(ReferenceDateEdit.EditValue))
     Finally
       RetryTimer.Enabled = True
     End Try
@@ -1240,7 +1240,7 @@ Public Class frmMainMenu
   ''' </summary>
   Private Sub SendLogButton_Click(sender As Object, e As EventArgs) Handles SendLogButton.Click
     RetryTimer.Enabled = False
-    logger.nq(StringTable.aba(-890370472))
+    logger.Trace(StringTable.aba(-890370472))
     Dim fileName As String = String.Format(StringTable.aba(-890370444), DateTime.Now.ToString("yyyy_MM_dd_HH_mm_ss").Replace(":"c, "_"c))
     If Not IO.Directory.Exists(AppDataPaths.EnsureExportDirectory()) Then
       IO.Directory.CreateDirectory(AppDataPaths.EnsureExportDirectory())
@@ -1261,7 +1261,7 @@ Public Class frmMainMenu
 
       SendDebugReport(IO.Path.Combine(AppDataPaths.EnsureExportDirectory(), fileName), dialog.email)
       logger = New AppLogger()
-      logger.ns(StringTable.aba(-890370426))
+      logger.Info(StringTable.aba(-890370426))
       DevExpress.XtraEditors.XtraMessageBox.Show(StringTable.aba(-890370412), StringTable.aba(-890370377), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
     End Using
   End Sub
@@ -1272,8 +1272,8 @@ Public Class frmMainMenu
   ''' result is not checked.
   ''' </summary>
   Private Sub StockSyncButton_Click(sender As Object, e As EventArgs) Handles StockSyncButton.Click
-    AppConfig.mf().ShowWaitForm()
-    AppConfig.mf().SetWaitCaption(StringTable.aba(-890370323))
+    AppConfig.GetMainForm().ShowWaitForm()
+    AppConfig.GetMainForm().SetWaitCaption(StringTable.aba(-890370323))
 
     Using s As New Session()
       Using articles As New XPCollection(Of articolo)(s)
@@ -1281,8 +1281,8 @@ Public Class frmMainMenu
         Dim index As Integer = 1
 
         For Each article As articolo In articles
-          AppConfig.mf().GetLogger().ns(String.Format(StringTable.aba(-890370313), index, total))
-          AppConfig.mf().SetWaitDescription(String.Format(StringTable.aba(-890371795), index, total))
+          AppConfig.GetMainForm().GetLogger().Info(String.Format(StringTable.aba(-890370313), index, total))
+          AppConfig.GetMainForm().SetWaitDescription(String.Format(StringTable.aba(-890371795), index, total))
           index = index + 1
 
           If Not CodeCatalog.IsKnownCode(article.idArticolo) Then
@@ -1291,7 +1291,7 @@ Public Class frmMainMenu
             Try
               response = request.sendToServer()
             Catch ex As Exception
-              AppConfig.mf().GetLogger().nx(String.Format(StringTable.aba(-890371789), article.idArticolo), ex)
+              AppConfig.GetMainForm().GetLogger().LogException(String.Format(StringTable.aba(-890371789), article.idArticolo), ex)
               Dim report As New ErrorReport(StringTable.aba(-890342502), ex, StringTable.aba(-890342477))
               report.SetExtraDetails(response)
               report.ShowReportDialog()
@@ -1303,7 +1303,7 @@ Public Class frmMainMenu
               Dim report As New ErrorReport(StringTable.aba(-890342502), ex, StringTable.aba(-890342477))
               report.SetExtraDetails(response)
               report.ShowReportDialog()
-              AppConfig.mf().GetLogger().nx(String.Format(StringTable.aba(-890371789), article.idArticolo), ex)
+              AppConfig.GetMainForm().GetLogger().LogException(String.Format(StringTable.aba(-890371789), article.idArticolo), ex)
               Continue For
             End Try
 
@@ -1311,7 +1311,7 @@ Public Class frmMainMenu
           End If
         Next
 
-        AppConfig.mf().CloseWaitForm()
+        AppConfig.GetMainForm().CloseWaitForm()
       End Using
     End Using
   End Sub

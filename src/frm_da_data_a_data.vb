@@ -23,7 +23,7 @@ Public Class frm_da_data_a_data
 
     Public Property daData As Date
         Get
-            Return Global.UrlCodec.hb(dt_da.DateTime)
+            Return Global.UrlCodec.StartOfDay(dt_da.DateTime)
         End Get
         Set(ByVal value As Date)
             dt_da.EditValue = value
@@ -33,7 +33,7 @@ Public Class frm_da_data_a_data
 
     Public Property aData As Date
         Get
-            Return Global.UrlCodec.hc(dt_a.DateTime)
+            Return Global.UrlCodec.EndOfDay(dt_a.DateTime)
         End Get
         Set(ByVal value As Date)
             dt_a.EditValue = value

@@ -30,12 +30,12 @@ Public Class DownloadTests
             newPoint = point.gid
         End Using
 
-        Assert.Equal(3, DateProcessor.fk(since, False))
+        Assert.Equal(3, DateProcessor.QueueChangesSince(since, False))
         Assert.Equal({newDoc}, Queued(TableRecord.eTABELLA.docTes))
         Assert.Equal({newCustomer}, Queued(TableRecord.eTABELLA.cliente))
         Assert.Equal({newPoint}, Queued(TableRecord.eTABELLA.fidelityPunto))
 
-        Assert.Equal(1, DateProcessor.fj(since))
+        Assert.Equal(1, DateProcessor.QueueDocumentsSince(since))
         Assert.Equal({newDoc, newDoc}, Queued(TableRecord.eTABELLA.docTes))
         Assert.Single(Queued(TableRecord.eTABELLA.cliente))
     End Sub

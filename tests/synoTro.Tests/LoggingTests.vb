@@ -41,10 +41,10 @@ Public Class LoggingTests
         Dim first As String = "first " & Guid.NewGuid().ToString()
         Dim second As String = "second " & Guid.NewGuid().ToString()
         Using logger As New AppLogger()
-            logger.ny(first, 80)
+            logger.Log(first, 80)
         End Using
         Using logger As New AppLogger()
-            logger.ns(second)
+            logger.Info(second)
         End Using
         Dim lines As String() = TestSupport.LogText().Split({Environment.NewLine}, StringSplitOptions.None)
         Assert.Matches("^\d{4}-\d\d-\d\d \d\d:\d\d:\d\d\t80\t" & first & "$", lines.Single(Function(l) l.Contains(first)))
