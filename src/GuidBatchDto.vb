@@ -23,9 +23,9 @@ Public Class GuidBatchDto
         _rootUrl = "_qfGid.php"
         _httpMethod = "setGids"
         _baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl
-        Dim s1 As String = RestClientBase.BuildSignedUrl(_baseUrl, _httpMethod)
-        Dim s As String = JsonConvert.SerializeObject(Me, CreateJsonSettings())
-        Return SendRequestWithBody(s1, s)
+        Dim signedQuery As String = RestClientBase.BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim jsonString As String = JsonConvert.SerializeObject(Me, CreateJsonSettings())
+        Return SendRequestWithBody(signedQuery, jsonString)
 
     End Function
 

@@ -3,8 +3,8 @@ Imports Newtonsoft.Json
 Public Class clsS_DocTes
     Inherits RestClientBase
 
-    Private _serie1 As clsS_fattureSerie
-    Private _piFedeltà As List(Of clsS_FidelityPunto)
+    Private _serie As clsS_fattureSerie
+    Private _puntiFedeltà As List(Of clsS_FidelityPunto)
     Private _righe As List(Of clsS_DocRig)
     Private _cliente As clsS_Cliente
     Private _dataCreazione As DateTime
@@ -94,16 +94,16 @@ Public Class clsS_DocTes
             _righe.Add(New clsS_DocRig(rig))
         Next
 
-        _piFedeltà = New List(Of clsS_FidelityPunto)
+        _puntiFedeltà = New List(Of clsS_FidelityPunto)
         For Each p As CALTEVEX.COM.dati.fidelityPunto In w.fidelityPuntoes
             If IsNothing(p.cliente) Then
                 AppConfig.GetMainForm().GetLogger().LogException("p.cliente = nothing " & _gid.ToString(), Nothing)
             Else
-                _piFedeltà.Add(New clsS_FidelityPunto(p))
+                _puntiFedeltà.Add(New clsS_FidelityPunto(p))
             End If
         Next
         If Not IsNothing(w.serie) Then
-            _serie1 = New clsS_fattureSerie(w.serie)
+            _serie = New clsS_fattureSerie(w.serie)
         End If
 
 
@@ -470,19 +470,19 @@ Public Class clsS_DocTes
 
     Public Property puntiFedeltà As List(Of clsS_FidelityPunto)
         Get
-            Return _piFedeltà
+            Return _puntiFedeltà
         End Get
         Set(value As List(Of clsS_FidelityPunto))
-            _piFedeltà = value
+            _puntiFedeltà = value
         End Set
     End Property
 
     Public Property serie As clsS_fattureSerie
         Get
-            Return _serie1
+            Return _serie
         End Get
         Set(value As clsS_fattureSerie)
-            _serie1 = value
+            _serie = value
         End Set
     End Property
 
@@ -491,11 +491,11 @@ Public Class clsS_DocTes
         _rootUrl = "/s_docTes"
         _httpMethod = Net.WebRequestMethods.Http.Post
         _baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl
-        Dim async1 As String = BuildSignedUrl(_baseUrl, _httpMethod)
-        Dim s As String
-        s = JsonConvert.SerializeObject(Me, CreateJsonSettings())
+        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim jsonString As String
+        jsonString = JsonConvert.SerializeObject(Me, CreateJsonSettings())
 
-        Return SendRequestWithBody(async1, s)
+        Return SendRequestWithBody(signedQuery, jsonString)
     End Function
 
 End Class

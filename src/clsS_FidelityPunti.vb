@@ -16,9 +16,9 @@ Public Class clsS_FidelityPunti
         _rootUrl = "/s_fidelityPunto" & "/dacreazione/" & daData.Ticks
         _httpMethod = Net.WebRequestMethods.Http.Get
         _baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl
-        Dim async1 As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
 
-        Return SendRequest(async1)
+        Return SendRequest(signedQuery)
     End Function
 
 

@@ -236,10 +236,10 @@ Public Class clsS_FidelityPunto
         _rootUrl = "_qfGid.php"
         _httpMethod = "setFidelityPuntoAsync"
         _baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl
-        Dim s1 As String = RestClientBase.BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = RestClientBase.BuildSignedUrl(_baseUrl, _httpMethod)
         ' The body carries every public property, including the nested customer.
-        Dim s As String = JsonConvert.SerializeObject(Me, CreateJsonSettings())
-        Return SendRequestWithBody(s1, s)
+        Dim jsonString As String = JsonConvert.SerializeObject(Me, CreateJsonSettings())
+        Return SendRequestWithBody(signedQuery, jsonString)
 
     End Function
 

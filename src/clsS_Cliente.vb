@@ -207,14 +207,12 @@ Public Class clsS_Articolo_updateStock
 
         ' BuildSignedUrl gets the complete URL and the method, so both must be set before it
         ' is called.
-        Dim pwd As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
 
         ' The body is the whole object, including price fields that were never filled in.
         Dim jsonString As String = Newtonsoft.Json.JsonConvert.SerializeObject(Me, CreateJsonSettings())
 
-        Dim response = SendRequestWithBody(pwd, jsonString)
-
-        Return response
+        Return SendRequestWithBody(signedQuery, jsonString)
     End Function
     Public Property gid As Guid
     Public Property carico As Decimal
@@ -690,13 +688,11 @@ Public Class clsS_Cliente
 
         _baseUrl = ResourceUrls.GetBaseUrl() + _rootUrl
 
-        Dim pwd As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
 
         Dim jsonString As String = Newtonsoft.Json.JsonConvert.SerializeObject(Me, CreateJsonSettings())
 
-        Dim response = SendRequestWithBody(pwd, jsonString)
-
-        Return response
+        Return SendRequestWithBody(signedQuery, jsonString)
     End Function
 
 
@@ -710,11 +706,11 @@ Public Class clsS_Cliente
 
         _baseUrl = ResourceUrls.GetBaseUrl() + _rootUrl
 
-        Dim pwd As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
 
 
         ' Unlike sendToServer, this sends no body.
-        Return SendRequest(pwd)
+        Return SendRequest(signedQuery)
 
     End Function
 
@@ -748,29 +744,27 @@ Public Class clsS_Clienti
 
         _baseUrl = ResourceUrls.GetBaseUrl() + _rootUrl
 
-        Dim pwd As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
 
         Dim jsonString As String = Newtonsoft.Json.JsonConvert.SerializeObject(Me, CreateJsonSettings())
 
-        Dim response = SendRequestWithBody(pwd, jsonString)
-
-        Return response
+        Return SendRequestWithBody(signedQuery, jsonString)
     End Function
 
     Friend Function getByDate(daData As Date) As String
         ' The date is sent as its tick count. For example, one day after DateTime.MinValue
         ' gives 864000000000. Ticks ignore DateTimeKind, so a local date and a UTC date with
         ' the same clock time send the same value.
-        _rootUrl = StringTable.aba(-890351120) & CStr(daData.Ticks)
+        _rootUrl = StringTable.aba(-890351120) & daData.Ticks
         _httpMethod = StringTable.aba(-890351260)
 
         _baseUrl = ResourceUrls.GetBaseUrl() + _rootUrl
 
-        Dim pwd As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
 
 
         ' Uses the same method string as getById, and no body is sent.
-        Return SendRequest(pwd)
+        Return SendRequest(signedQuery)
 
     End Function
 
