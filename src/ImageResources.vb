@@ -8,28 +8,28 @@ Namespace Global
             Return New Bitmap(16, 16)
         End Function
 
-        Friend Shared Function ey() As Image
+        Friend Shared Function SaveSettingsImage() As Image
             Return Blank()
         End Function
-        Friend Shared Function ez() As Image
+        Friend Shared Function BackImage() As Image
             Return Blank()
         End Function
-        Friend Shared Function fa() As Image
+        Friend Shared Function ResetImage() As Image
             Return Blank()
         End Function
-        Friend Shared Function fd() As Image
+        Friend Shared Function SettingsImage() As Image
             Return Blank()
         End Function
-        Friend Shared Function ff() As Image
+        Friend Shared Function DateImage() As Image
             Return Blank()
         End Function
-        Friend Shared Function fg() As Image
+        Friend Shared Function ExitImage() As Image
             Return Blank()
         End Function
-        Friend Shared Function fh() As Image
+        Friend Shared Function StockSyncImage() As Image
             Return Blank()
         End Function
-        Friend Shared Function fc() As DevExpress.Utils.Svg.SvgImage
+        Friend Shared Function DateRangeSvgImage() As DevExpress.Utils.Svg.SvgImage
             Return New DevExpress.Utils.Svg.SvgImage()
         End Function
         Friend Shared ReadOnly Property clock_32x32 As DevExpress.Utils.Svg.SvgImage

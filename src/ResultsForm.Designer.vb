@@ -23,18 +23,18 @@ Partial Class ResultsForm
         Me.MainLayout = New DevExpress.XtraLayout.LayoutControl()
         Me.ResultsGrid = New DevExpress.XtraGrid.GridControl()
         Me.ResultsView = New DevExpress.XtraGrid.Views.Grid.GridView()
-        Me.FirstColumn = New DevExpress.XtraGrid.Columns.GridColumn()
-        Me.SecondColumn = New DevExpress.XtraGrid.Columns.GridColumn()
-        Me.ThirdColumn = New DevExpress.XtraGrid.Columns.GridColumn()
-        Me.FourthColumn = New DevExpress.XtraGrid.Columns.GridColumn()
-        Me.FifthColumn = New DevExpress.XtraGrid.Columns.GridColumn()
+        Me.ArticleIdColumn = New DevExpress.XtraGrid.Columns.GridColumn()
+        Me.DescriptionColumn = New DevExpress.XtraGrid.Columns.GridColumn()
+        Me.StoreColumn = New DevExpress.XtraGrid.Columns.GridColumn()
+        Me.AddressColumn = New DevExpress.XtraGrid.Columns.GridColumn()
+        Me.CityColumn = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.AmountColumn = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.CancelButton = New DevExpress.XtraEditors.SimpleButton()
-        Me.OkButton = New DevExpress.XtraEditors.SimpleButton()
+        Me.CloseButton = New DevExpress.XtraEditors.SimpleButton()
         Me.RootGroup = New DevExpress.XtraLayout.LayoutControlGroup()
         Me.GridItem = New DevExpress.XtraLayout.LayoutControlItem()
         Me.CancelItem = New DevExpress.XtraLayout.LayoutControlItem()
-        Me.OkItem = New DevExpress.XtraLayout.LayoutControlItem()
+        Me.CloseItem = New DevExpress.XtraLayout.LayoutControlItem()
         CType(Me.MainLayout, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.MainLayout.SuspendLayout()
         CType(Me.ResultsGrid, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -42,14 +42,14 @@ Partial Class ResultsForm
         CType(Me.RootGroup, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.GridItem, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.CancelItem, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.OkItem, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CloseItem, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'MainLayout
         '
         Me.MainLayout.Controls.Add(Me.ResultsGrid)
         Me.MainLayout.Controls.Add(Me.CancelButton)
-        Me.MainLayout.Controls.Add(Me.OkButton)
+        Me.MainLayout.Controls.Add(Me.CloseButton)
         Me.MainLayout.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MainLayout.Location = New System.Drawing.Point(0, 0)
         Me.MainLayout.Name = "LayoutControl1"
@@ -70,50 +70,50 @@ Partial Class ResultsForm
         '
         'ResultsView
         '
-        Me.ResultsView.Columns.AddRange(New DevExpress.XtraGrid.Columns.GridColumn() {Me.FirstColumn, Me.SecondColumn, Me.ThirdColumn, Me.FourthColumn, Me.FifthColumn, Me.AmountColumn})
+        Me.ResultsView.Columns.AddRange(New DevExpress.XtraGrid.Columns.GridColumn() {Me.ArticleIdColumn, Me.DescriptionColumn, Me.StoreColumn, Me.AddressColumn, Me.CityColumn, Me.AmountColumn})
         Me.ResultsView.GridControl = Me.ResultsGrid
         Me.ResultsView.Name = "GridView1"
         Me.ResultsView.OptionsView.ShowGroupPanel = False
         '
-        'FirstColumn
+        'ArticleIdColumn
         '
-        Me.FirstColumn.Caption = "CODICE FISCALE"
-        Me.FirstColumn.FieldName = "idArticolo"
-        Me.FirstColumn.Name = "colCODFISCSTU"
-        Me.FirstColumn.Visible = True
-        Me.FirstColumn.VisibleIndex = 0
+        Me.ArticleIdColumn.Caption = "CODICE FISCALE"
+        Me.ArticleIdColumn.FieldName = "idArticolo"
+        Me.ArticleIdColumn.Name = "colCODFISCSTU"
+        Me.ArticleIdColumn.Visible = True
+        Me.ArticleIdColumn.VisibleIndex = 0
         '
-        'SecondColumn
+        'DescriptionColumn
         '
-        Me.SecondColumn.Caption = "COGNOME"
-        Me.SecondColumn.FieldName = "descrizione"
-        Me.SecondColumn.Name = "colCOGNOME"
-        Me.SecondColumn.Visible = True
-        Me.SecondColumn.VisibleIndex = 1
+        Me.DescriptionColumn.Caption = "COGNOME"
+        Me.DescriptionColumn.FieldName = "descrizione"
+        Me.DescriptionColumn.Name = "colCOGNOME"
+        Me.DescriptionColumn.Visible = True
+        Me.DescriptionColumn.VisibleIndex = 1
         '
-        'ThirdColumn
+        'StoreColumn
         '
-        Me.ThirdColumn.Caption = "NOME"
-        Me.ThirdColumn.FieldName = "punto_vendita"
-        Me.ThirdColumn.Name = "colNOME"
-        Me.ThirdColumn.Visible = True
-        Me.ThirdColumn.VisibleIndex = 2
+        Me.StoreColumn.Caption = "NOME"
+        Me.StoreColumn.FieldName = "punto_vendita"
+        Me.StoreColumn.Name = "colNOME"
+        Me.StoreColumn.Visible = True
+        Me.StoreColumn.VisibleIndex = 2
         '
-        'FourthColumn
+        'AddressColumn
         '
-        Me.FourthColumn.Caption = "PROVINCIA"
-        Me.FourthColumn.FieldName = "indirizzo"
-        Me.FourthColumn.Name = "colPROVINCIA"
-        Me.FourthColumn.Visible = True
-        Me.FourthColumn.VisibleIndex = 3
+        Me.AddressColumn.Caption = "PROVINCIA"
+        Me.AddressColumn.FieldName = "indirizzo"
+        Me.AddressColumn.Name = "colPROVINCIA"
+        Me.AddressColumn.Visible = True
+        Me.AddressColumn.VisibleIndex = 3
         '
-        'FifthColumn
+        'CityColumn
         '
-        Me.FifthColumn.Caption = "VOTO DIPLOMA"
-        Me.FifthColumn.FieldName = "city"
-        Me.FifthColumn.Name = "colVoti"
-        Me.FifthColumn.Visible = True
-        Me.FifthColumn.VisibleIndex = 4
+        Me.CityColumn.Caption = "VOTO DIPLOMA"
+        Me.CityColumn.FieldName = "city"
+        Me.CityColumn.Name = "colVoti"
+        Me.CityColumn.Visible = True
+        Me.CityColumn.VisibleIndex = 4
         '
         'AmountColumn
         '
@@ -138,21 +138,21 @@ Partial Class ResultsForm
         Me.CancelButton.TabIndex = 4
         Me.CancelButton.Text = "ESEGUI"
         '
-        'OkButton
+        'CloseButton
         '
-        Me.OkButton.ImageOptions.Image = CType(resources.GetObject("cmdAnnulla.ImageOptions.Image"), System.Drawing.Image)
-        Me.OkButton.Location = New System.Drawing.Point(441, 348)
-        Me.OkButton.Name = "cmdAnnulla"
-        Me.OkButton.Size = New System.Drawing.Size(425, 36)
-        Me.OkButton.StyleController = Me.MainLayout
-        Me.OkButton.TabIndex = 5
-        Me.OkButton.Text = "ANNULLA E CHIUDI"
+        Me.CloseButton.ImageOptions.Image = CType(resources.GetObject("cmdAnnulla.ImageOptions.Image"), System.Drawing.Image)
+        Me.CloseButton.Location = New System.Drawing.Point(441, 348)
+        Me.CloseButton.Name = "cmdAnnulla"
+        Me.CloseButton.Size = New System.Drawing.Size(425, 36)
+        Me.CloseButton.StyleController = Me.MainLayout
+        Me.CloseButton.TabIndex = 5
+        Me.CloseButton.Text = "ANNULLA E CHIUDI"
         '
         'RootGroup
         '
         Me.RootGroup.EnableIndentsWithoutBorders = DevExpress.Utils.DefaultBoolean.[True]
         Me.RootGroup.GroupBordersVisible = False
-        Me.RootGroup.Items.AddRange(New DevExpress.XtraLayout.BaseLayoutItem() {Me.GridItem, Me.CancelItem, Me.OkItem})
+        Me.RootGroup.Items.AddRange(New DevExpress.XtraLayout.BaseLayoutItem() {Me.GridItem, Me.CancelItem, Me.CloseItem})
         Me.RootGroup.Name = "Root"
         Me.RootGroup.Size = New System.Drawing.Size(878, 396)
         Me.RootGroup.TextVisible = False
@@ -177,16 +177,16 @@ Partial Class ResultsForm
         Me.CancelItem.TextSize = New System.Drawing.Size(0, 0)
         Me.CancelItem.TextVisible = False
         '
-        'OkItem
+        'CloseItem
         '
-        Me.OkItem.Control = Me.OkButton
-        Me.OkItem.ControlAlignment = System.Drawing.ContentAlignment.TopLeft
-        Me.OkItem.CustomizationFormText = "LayoutControlItem4"
-        Me.OkItem.Location = New System.Drawing.Point(429, 336)
-        Me.OkItem.Name = "LayoutControlItem4"
-        Me.OkItem.Size = New System.Drawing.Size(429, 40)
-        Me.OkItem.TextSize = New System.Drawing.Size(0, 0)
-        Me.OkItem.TextVisible = False
+        Me.CloseItem.Control = Me.CloseButton
+        Me.CloseItem.ControlAlignment = System.Drawing.ContentAlignment.TopLeft
+        Me.CloseItem.CustomizationFormText = "LayoutControlItem4"
+        Me.CloseItem.Location = New System.Drawing.Point(429, 336)
+        Me.CloseItem.Name = "LayoutControlItem4"
+        Me.CloseItem.Size = New System.Drawing.Size(429, 40)
+        Me.CloseItem.TextSize = New System.Drawing.Size(0, 0)
+        Me.CloseItem.TextVisible = False
         '
         'ResultsForm
         '
@@ -205,7 +205,7 @@ Partial Class ResultsForm
         CType(Me.RootGroup, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.GridItem, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.CancelItem, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.OkItem, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CloseItem, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
@@ -214,14 +214,14 @@ Partial Class ResultsForm
     Friend WithEvents ResultsGrid As DevExpress.XtraGrid.GridControl
     Friend WithEvents ResultsView As DevExpress.XtraGrid.Views.Grid.GridView
     Friend Shadows WithEvents CancelButton As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents OkButton As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents CloseButton As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents GridItem As DevExpress.XtraLayout.LayoutControlItem
     Friend WithEvents CancelItem As DevExpress.XtraLayout.LayoutControlItem
-    Friend WithEvents OkItem As DevExpress.XtraLayout.LayoutControlItem
-    Friend WithEvents FirstColumn As DevExpress.XtraGrid.Columns.GridColumn
-    Friend WithEvents SecondColumn As DevExpress.XtraGrid.Columns.GridColumn
-    Friend WithEvents ThirdColumn As DevExpress.XtraGrid.Columns.GridColumn
-    Friend WithEvents FourthColumn As DevExpress.XtraGrid.Columns.GridColumn
-    Friend WithEvents FifthColumn As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents CloseItem As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents ArticleIdColumn As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents DescriptionColumn As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents StoreColumn As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents AddressColumn As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents CityColumn As DevExpress.XtraGrid.Columns.GridColumn
     Friend WithEvents AmountColumn As DevExpress.XtraGrid.Columns.GridColumn
 End Class

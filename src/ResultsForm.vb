@@ -17,7 +17,7 @@ Public NotInheritable Class ResultsForm
         ResultsGrid.DataSource = Tabella
     End Sub
 
-    Private Sub OkButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OkButton.Click
+    Private Sub CloseButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CloseButton.Click
         Me.DialogResult = DialogResult.Cancel
     End Sub
 End Class

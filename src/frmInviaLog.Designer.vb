@@ -155,7 +155,7 @@ Partial Class frmInviaLog
         'btnAnnulla
         '
         Me.btnAnnulla.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btnAnnulla.Image = CType(ImageResources.btnAnnulla, System.Drawing.Image)
+        Me.btnAnnulla.Image = ImageResources.btnAnnulla
         Me.btnAnnulla.Location = New System.Drawing.Point(12, 234)
         Me.btnAnnulla.Name = "btnAnnulla"
         Me.btnAnnulla.Size = New System.Drawing.Size(223, 38)
@@ -178,7 +178,7 @@ Partial Class frmInviaLog
         'btnOk
         '
         Me.btnOk.DialogResult = System.Windows.Forms.DialogResult.OK
-        Me.btnOk.Image = CType(ImageResources.btnOk, System.Drawing.Image)
+        Me.btnOk.Image = ImageResources.btnOk
         Me.btnOk.Location = New System.Drawing.Point(239, 234)
         Me.btnOk.Name = "btnOk"
         Me.btnOk.Size = New System.Drawing.Size(225, 38)

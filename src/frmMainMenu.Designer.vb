@@ -109,7 +109,7 @@ Partial Class frmMainMenu
     '
     'ExitButton
     '
-    Me.ExitButton.ImageOptions.Image = ImageResources.fg()
+    Me.ExitButton.ImageOptions.Image = ImageResources.ExitImage()
     Me.ExitButton.Location = New System.Drawing.Point(406, 274)
     Me.ExitButton.Name = "btnMinimize"
     Me.ExitButton.Size = New System.Drawing.Size(163, 43)
@@ -198,7 +198,7 @@ Partial Class frmMainMenu
     '
     'ResetButton
     '
-    Me.ResetButton.ImageOptions.Image = ImageResources.fa()
+    Me.ResetButton.ImageOptions.Image = ImageResources.ResetImage()
     Me.ResetButton.Location = New System.Drawing.Point(221, 290)
     Me.ResetButton.Name = "btnLoginCloud"
     Me.ResetButton.Size = New System.Drawing.Size(75, 23)
@@ -208,7 +208,7 @@ Partial Class frmMainMenu
     '
     'SettingsButton
     '
-    Me.SettingsButton.ImageOptions.Image = ImageResources.fd()
+    Me.SettingsButton.ImageOptions.Image = ImageResources.SettingsImage()
     Me.SettingsButton.Location = New System.Drawing.Point(3, 274)
     Me.SettingsButton.Name = "btnLogoutCloud"
     Me.SettingsButton.Size = New System.Drawing.Size(150, 43)
@@ -248,7 +248,7 @@ Partial Class frmMainMenu
     '
     'DateRangeButton
     '
-    Me.DateRangeButton.ImageOptions.SvgImage = ImageResources.fc()
+    Me.DateRangeButton.ImageOptions.SvgImage = ImageResources.DateRangeSvgImage()
     Me.DateRangeButton.Location = New System.Drawing.Point(24, 217)
     Me.DateRangeButton.Name = "btnReToken"
     Me.DateRangeButton.Size = New System.Drawing.Size(220, 36)
@@ -258,7 +258,7 @@ Partial Class frmMainMenu
     '
     'StockSyncButton
     '
-    Me.StockSyncButton.ImageOptions.Image = ImageResources.fh()
+    Me.StockSyncButton.ImageOptions.Image = ImageResources.StockSyncImage()
     Me.StockSyncButton.Location = New System.Drawing.Point(24, 177)
     Me.StockSyncButton.Name = "btnForceResend"
     Me.StockSyncButton.Size = New System.Drawing.Size(165, 36)
@@ -298,7 +298,7 @@ Partial Class frmMainMenu
     '
     'ProcessDateButton
     '
-    Me.ProcessDateButton.ImageOptions.Image = ImageResources.ff()
+    Me.ProcessDateButton.ImageOptions.Image = ImageResources.DateImage()
     Me.ProcessDateButton.Location = New System.Drawing.Point(358, 177)
     Me.ProcessDateButton.Name = "btnVerifica"
     Me.ProcessDateButton.Size = New System.Drawing.Size(177, 36)
@@ -318,7 +318,7 @@ Partial Class frmMainMenu
     '
     'SaveSettingsButton
     '
-    Me.SaveSettingsButton.ImageOptions.Image = ImageResources.ey()
+    Me.SaveSettingsButton.ImageOptions.Image = ImageResources.SaveSettingsImage()
     Me.SaveSettingsButton.Location = New System.Drawing.Point(281, 279)
     Me.SaveSettingsButton.Name = "btnForzaReset"
     Me.SaveSettingsButton.Size = New System.Drawing.Size(266, 36)
@@ -328,7 +328,7 @@ Partial Class frmMainMenu
     '
     'BackButton
     '
-    Me.BackButton.ImageOptions.Image = ImageResources.ez()
+    Me.BackButton.ImageOptions.Image = ImageResources.BackImage()
     Me.BackButton.Location = New System.Drawing.Point(12, 279)
     Me.BackButton.Name = "btnSync"
     Me.BackButton.Size = New System.Drawing.Size(265, 36)
@@ -355,7 +355,7 @@ Partial Class frmMainMenu
     '
     'CheckDatesButton
     '
-    Me.CheckDatesButton.ImageOptions.Image = ImageResources.ff()
+    Me.CheckDatesButton.ImageOptions.Image = ImageResources.DateImage()
     Me.CheckDatesButton.Location = New System.Drawing.Point(193, 177)
     Me.CheckDatesButton.Name = "btnGetById"
     Me.CheckDatesButton.Size = New System.Drawing.Size(161, 36)
@@ -375,7 +375,7 @@ Partial Class frmMainMenu
     '
     'HeaderLabel
     '
-    Me.HeaderLabel.Appearance.Image = ImageResources.fd()
+    Me.HeaderLabel.Appearance.Image = ImageResources.SettingsImage()
     Me.HeaderLabel.Appearance.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
     Me.HeaderLabel.Appearance.Options.UseImage = True
     Me.HeaderLabel.Appearance.Options.UseImageAlign = True

@@ -72,7 +72,7 @@ Public Class SearchTests
             Dim shown = form.ResultsGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value)))
             Assert.Equal({"A1|Maglia|PV1|Via Roma 1|Milano|4.5", "A1|Maglia|PV2|Corso Italia 9|Torino|2"}, shown)
             ' The button labelled "ANNULLA E CHIUDI" cancels.
-            form.OkButton.PerformClick()
+            form.CloseButton.PerformClick()
             Assert.Equal(DialogResult.Cancel, form.DialogResult)
         End Using
     End Sub
