@@ -21,8 +21,8 @@ Public NotInheritable Class AppDataPaths
             Try
                 Directory.CreateDirectory(subFolder)
             Catch ex As Exception
-                Dim bEx As New ErrorReport(StringTable.aba(-890350565), ex, StringTable.aba(-890350531))
-                bEx.ShowErrorDialog(True)
+                Dim report As New ErrorReport(StringTable.aba(-890350565), ex, StringTable.aba(-890350531))
+                report.ShowErrorDialog(True)
             End Try
         End If
         Return subFolder
@@ -37,8 +37,8 @@ Public NotInheritable Class AppDataPaths
             Try
                 Directory.CreateDirectory(subFolder)
             Catch ex As Exception
-                Dim bEx As New ErrorReport(StringTable.aba(-890350565), ex, StringTable.aba(-890350457))
-                bEx.ShowErrorDialog(True)
+                Dim report As New ErrorReport(StringTable.aba(-890350565), ex, StringTable.aba(-890350457))
+                report.ShowErrorDialog(True)
             End Try
         End If
         Return subFolder

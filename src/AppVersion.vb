@@ -3,15 +3,15 @@
 ''' comes from the assembly info.
 ''' </summary>
 Public NotInheritable Class AppVersion
-    Private versionJson As String
+    Private storedVersion As String
 
     Friend Sub New()
         Dim dn As caltevex.com.DNSettings = SettingsProvider.GetSettings()
-        Me.versionJson = dn.getValue("general", String.Empty, AppPaths.GetDefaultSettingsKey())
+        Me.storedVersion = dn.getValue("general", String.Empty, AppPaths.GetDefaultSettingsKey())
         ' An empty setting is filled once with the running four-part version and saved.
-        If String.IsNullOrWhiteSpace(Me.versionJson) Then
-            versionJson = FormatVersion()
-            dn.setValue("general", versionJson, AppPaths.GetDefaultSettingsKey())
+        If String.IsNullOrWhiteSpace(Me.storedVersion) Then
+            storedVersion = FormatVersion()
+            dn.setValue("general", storedVersion, AppPaths.GetDefaultSettingsKey())
         End If
         dn = Nothing
     End Sub
@@ -21,29 +21,29 @@ Public NotInheritable Class AppVersion
     End Function
     Friend Shared Function FormatVersion() As String
         Return String.Format("{0}.{1}.{2}.{3}",
-            SharedInstances.GetAbInstance().Info.Version.Major,
-            SharedInstances.GetAbInstance().Info.Version.Minor,
-            SharedInstances.GetAbInstance().Info.Version.Build,
-            SharedInstances.GetAbInstance().Info.Version.Revision)
+            SharedInstances.GetApplication().Info.Version.Major,
+            SharedInstances.GetApplication().Info.Version.Minor,
+            SharedInstances.GetApplication().Info.Version.Build,
+            SharedInstances.GetApplication().Info.Version.Revision)
     End Function
     Friend Shared Function FormatShortVersion() As String
         Return String.Format("{0}.{1}.{2}",
-            SharedInstances.GetAbInstance().Info.Version.Major,
-            SharedInstances.GetAbInstance().Info.Version.Minor,
-            SharedInstances.GetAbInstance().Info.Version.Build)
+            SharedInstances.GetApplication().Info.Version.Major,
+            SharedInstances.GetApplication().Info.Version.Minor,
+            SharedInstances.GetApplication().Info.Version.Build)
     End Function
 
     ''' <summary>
-    ''' Overwrites the stored value only. The versionJson of existing instances is left unchanged.
+    ''' Overwrites the stored value only. The storedVersion of existing instances is left unchanged.
     ''' </summary>
     Friend Shared Sub SaveVersion()
         SettingsProvider.GetSettings().setValue("general", FormatVersion(), AppPaths.GetDefaultSettingsKey())
     End Sub
     Public Function GetStoredVersion() As String
-        Return versionJson
+        Return storedVersion
     End Function
 
-    Public Sub SetStoredVersion(versionJson As String)
-        Me.versionJson = versionJson
+    Public Sub SetStoredVersion(storedVersion As String)
+        Me.storedVersion = storedVersion
     End Sub
 End Class

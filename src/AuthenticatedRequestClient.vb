@@ -5,17 +5,16 @@ Public NotInheritable Class AuthenticatedRequestClient
     Inherits RestClientBase
 
     ''' <summary>
-    ''' Route and method must be set before signing, because the signed URL is built from them. The
-    ''' JSON body pairs namefile with a fixed value. Returns the raw response text.
+    ''' Route and method must be set before signing, because the signed query is built from them. The
+    ''' JSON body pairs docGid with a fixed value. Returns the raw response text.
     ''' </summary>
-    Friend Function BuildAuthenticatedRequest(ByVal namefile As String) As String
-        Me._rootUrl = String.Format(StringTable.aba(-890350737), namefile)
+    Friend Function SendAuthenticatedRequest(ByVal docGid As String) As String
+        Me._rootUrl = String.Format(StringTable.aba(-890350737), docGid)
         Me._httpMethod = StringTable.aba(-890350726)
         Me._baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl
-        Dim auth As String = BuildSignedUrl(_baseUrl, _httpMethod)
-        Dim jsonResult As String = JObject.FromObject(New ActionPair(Of String, String)(namefile, StringTable.aba(-890350705))).ToString
-        Dim res As String = SendRequestWithBody(auth, jsonResult)
-        Return res
+        Dim signedQuery As String = BuildSignedQuery(_baseUrl, _httpMethod)
+        Dim jsonString As String = JObject.FromObject(New ActionPair(Of String, String)(docGid, StringTable.aba(-890350705))).ToString
+        Return SendRequestWithBody(signedQuery, jsonString)
     End Function
 
 End Class

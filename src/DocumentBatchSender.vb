@@ -6,7 +6,7 @@ Imports DevExpress.Xpo
 ''' collected, and the loop goes on. A single summary message is shown at the end.
 ''' </summary>
 Public NotInheritable Class DocumentBatchSender
-    Friend Shared Sub SendDocumentsBetween(ByVal dataDa As Date, ByVal dataA As Date, ByRef sl As AppLogger)
+    Friend Shared Sub SendDocumentsBetween(ByVal dataDa As Date, ByVal dataA As Date, ByRef logger As AppLogger)
         Dim errList As New List(Of String)
 
         AppConfig.GetMainForm().ShowWaitForm()
@@ -33,22 +33,22 @@ Public NotInheritable Class DocumentBatchSender
                         Dim sDoc As New synoTro.clsS_DocTes(doc)
                         Try
                             risp = sDoc.sendToServer
-                            sl.Info(StringTable.aba(-890340950) & risp)
+                            logger.Info(StringTable.aba(-890340950) & risp)
                         Catch ex As WebException
-                            sl.LogException(StringTable.aba(-890340917), ex)
+                            logger.LogException(StringTable.aba(-890340917), ex)
                             errList.Add(String.Format(StringTable.aba(-890340909), doc.tipoDoc, doc.numDoc, doc.dataDoc))
                             ' Continue For skips the result check below, so a thrown failure is listed
                             ' only once.
                             Continue For
                         Catch ex As Exception
-                            sl.LogException(StringTable.aba(-890340917), ex)
+                            logger.LogException(StringTable.aba(-890340917), ex)
                             errList.Add(String.Format(StringTable.aba(-890341369), doc.tipoDoc, doc.numDoc, doc.dataDoc))
                             Continue For
                         End Try
                         ' A call that returns without an exception but with a non-success answer still
                         ' counts as a failure.
                         If Not synoTro.frmMainMenu.IsSuccessResult(risp) Then
-                            sl.Log(StringTable.aba(-890340917), 100)
+                            logger.Log(StringTable.aba(-890340917), 100)
                             errList.Add(String.Format(StringTable.aba(-890341320), doc.tipoDoc, doc.numDoc, doc.dataDoc))
                         End If
 

@@ -6,17 +6,17 @@ Imports System.Text
 ''' </summary>
 Public NotInheritable Class ErrorReport
     Private _extraDetails As String
-    Private _errorGuid As String
+    Private _referenceCode As String
 
     Private _exception As Exception
 
-    Private _defaultExplanationMsg As String
+    Private _explanation As String
 
-    Private _friendlyExplanationMsg As String
+    Private _summary As String
     Private ReadOnly _appName As String
     Private ReadOnly _appVersionStr As String
     Private ReadOnly _appVersion As Version
-    Private _htmlReport As String
+    Private _reportText As String
 
     ''' <summary>
     ''' The exception may be Nothing; the reference code then becomes "Default" and the report says
@@ -24,19 +24,19 @@ Public NotInheritable Class ErrorReport
     ''' </summary>
     Public Sub New(operationDesc As String, _error As Exception, Optional explanation As String = "Si è verificato un errore durante l'esecuzione dell'azione richiesta")
         _appName = String.Empty
-        _htmlReport = ""
-        _friendlyExplanationMsg = operationDesc
-        _defaultExplanationMsg = explanation
+        _reportText = ""
+        _summary = operationDesc
+        _explanation = explanation
         _exception = _error
         If _exception IsNot Nothing Then
             ' The reference code is the exception type name with "System." and "Devart." removed,
             ' so System.IO.IOException gives "IO.IOException".
-            _errorGuid = _exception.GetType().ToString().Replace("System.", String.Empty).Replace("Devart.", String.Empty)
+            _referenceCode = _exception.GetType().ToString().Replace("System.", String.Empty).Replace("Devart.", String.Empty)
         Else
-            _errorGuid = "Default"
+            _referenceCode = "Default"
         End If
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetEntryAssembly()
-        _appName = SharedInstances.GetAbInstance().Info.Title
+        _appName = SharedInstances.GetApplication().Info.Title
         _appVersion = myAssembly.GetName().Version
         ' Chr(34) is a double quote. The server receives the title with this quote appended.
         _appName += Chr(34)
@@ -57,13 +57,13 @@ Public NotInheritable Class ErrorReport
         End If
         doCreateReport()
         Using f As New RegistrationForm(Me)
-            f.SetUserName(Me._friendlyExplanationMsg)
+            f.SetSummary(Me._summary)
             ' In send mode the explanation is shown. Otherwise a fixed notice that carries the
             ' reference code replaces it.
             If allowSendMode Then
-                f.SetDisplayName(Me._defaultExplanationMsg)
+                f.SetExplanation(Me._explanation)
             Else
-                f.SetDisplayName(String.Format("Questo report verra inviato nella vostra casella di posta elettronica Fornitore Esempio il giorno di evasione delle pratiche in contatto con il team di helpdeskonline Fornitore Esempio." + Environment.NewLine + "Riferimento per l'errore: {0}", _errorGuid))
+                f.SetExplanation(String.Format("Questo report verra inviato nella vostra casella di posta elettronica Fornitore Esempio il giorno di evasione delle pratiche in contatto con il team di helpdeskonline Fornitore Esempio." + Environment.NewLine + "Riferimento per l'errore: {0}", _referenceCode))
             End If
             risp = f.ShowDialog()
         End Using
@@ -71,27 +71,27 @@ Public NotInheritable Class ErrorReport
     End Function
 
     ''' <summary>
-    ''' Builds the report, then the form is asked to SendRegistration instead of ShowDialog.
+    ''' Builds the report, then the form is asked to LogReport instead of ShowDialog.
     ''' </summary>
     Public Sub ShowReportDialog()
         doCreateReport()
-        _htmlReport = String.Format("", "", _htmlReport)
+        _reportText = String.Format("", "", _reportText)
         Using f As New RegistrationForm(Me)
-            f.SendRegistration()
+            f.LogReport()
         End Using
     End Sub
 
     ''' <summary>
     ''' The fixed order is: time, reference date, summary, explanation, then exception details and
     ''' extra details. The extra details are added only when they are not blank. The result
-    ''' overwrites _htmlReport, which holds plain text despite its name.
+    ''' overwrites _reportText.
     ''' </summary>
     Private Sub doCreateReport()
         Dim _report As New StringBuilder
         _report.AppendLine("Data e Ora= " + CStr(DateTime.Now))
         _report.AppendLine("Utente= " + CStr(BuildDateProvider.GetReferenceDate()))
-        _report.AppendLine(Me._friendlyExplanationMsg)
-        _report.AppendLine(Me._defaultExplanationMsg)
+        _report.AppendLine(Me._summary)
+        _report.AppendLine(Me._explanation)
         If Me._exception IsNot Nothing Then
             _report.AppendLine(Me._exception.Message())
             _report.AppendLine("Stack trace MINIMALE ->")
@@ -106,7 +106,7 @@ Public NotInheritable Class ErrorReport
             _report.AppendLine("")
             _report.AppendLine(Me._extraDetails)
         End If
-        _htmlReport = _report.ToString()
+        _reportText = _report.ToString()
     End Sub
 
     ''' <summary>
@@ -115,7 +115,7 @@ Public NotInheritable Class ErrorReport
     ''' and body are not checked.
     ''' </summary>
     Private Function sendReportToServer(userNote As String, userContact As String) As Boolean
-        If String.IsNullOrWhiteSpace(_htmlReport) Then
+        If String.IsNullOrWhiteSpace(_reportText) Then
             Return False
         End If
         Dim productKey As String = String.Empty
@@ -137,7 +137,7 @@ Public NotInheritable Class ErrorReport
                     ' Each value is encrypted on its own with the public key; False selects the
                     ' public key in Chilkat.
                     request.AddParam("", rsa.EncryptStringENC(productKey, False))
-                    request.AddParam("", rsa.EncryptStringENC(_htmlReport, False))
+                    request.AddParam("", rsa.EncryptStringENC(_reportText, False))
                     request.AddParam("", rsa.EncryptStringENC(_appName, False))
                     request.AddParam("", rsa.EncryptStringENC(AppVersion.FormatVersion(), False))
                     request.AddParam("", rsa.EncryptStringENC(AppPaths.GetStoredToken(), False))
@@ -193,10 +193,10 @@ Public NotInheritable Class ErrorReport
         htmlReport.AppendLine(Me._exception.StackTrace)
     End Sub
     Public Function GetSummary() As String
-        Return Me._friendlyExplanationMsg
+        Return Me._summary
     End Function
-    Public Sub SetSummary(_friendlyExplanationMsg As String)
-        Me._friendlyExplanationMsg = _friendlyExplanationMsg
+    Public Sub SetSummary(value As String)
+        Me._summary = value
     End Sub
 
     Public Function GetException() As Exception
@@ -215,7 +215,7 @@ Public NotInheritable Class ErrorReport
         Return Me._appName
     End Function
     Public Function GetReportText() As String
-        Return Me._htmlReport
+        Return Me._reportText
     End Function
     Public Function GetSupportContact() As String
         Return Me._appVersionStr

@@ -23,7 +23,7 @@ Public Class GuidBatchDto
         _rootUrl = "_qfGid.php"
         _httpMethod = "setGids"
         _baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl
-        Dim signedQuery As String = RestClientBase.BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = RestClientBase.BuildSignedQuery(_baseUrl, _httpMethod)
         Dim jsonString As String = JsonConvert.SerializeObject(Me, CreateJsonSettings())
         Return SendRequestWithBody(signedQuery, jsonString)
 

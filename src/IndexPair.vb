@@ -2,24 +2,24 @@
 ''' Holder for two integers. Both read as 0 until set.
 ''' </summary>
 Public NotInheritable Class IndexPair
-    Private _premium As Integer
-    Private _mailBox As Integer
+    Private _firstValue As Integer
+    Private _secondValue As Integer
 
 #Region "Proprieta"
     Public Function GetSecondValue() As Integer
-        Return _mailBox
+        Return _secondValue
     End Function
 
     Public Sub SetSecondValue(ByVal value As Integer)
-        _mailBox = value
+        _secondValue = value
     End Sub
 
     Public Function GetFirstValue() As Integer
-        Return _premium
+        Return _firstValue
     End Function
 
     Public Sub SetFirstValue(ByVal value As Integer)
-        _premium = value
+        _firstValue = value
     End Sub
 #End Region
 End Class

@@ -8,17 +8,17 @@ Public NotInheritable Class RecordKey
     Private _tbl As Int16
     Private _gid As Guid
 
-    Private Sub New(tmp_gid As Guid, tmp_tbl As Int16)
-        _gid = tmp_gid
-        _tbl = tmp_tbl
+    Private Sub New(gid As Guid, tbl As Int16)
+        _gid = gid
+        _tbl = tbl
     End Sub
     ''' <summary>
     ''' Guid, table id and Oid are copied from the row here. Later changes to the row do not reach
     ''' this key.
     ''' </summary>
-    Public Sub New(ByVal _Row As TableRecord)
-        Me.New(_Row.gid, _Row.tbl)
-        _oid = _Row.Oid
+    Public Sub New(ByVal row As TableRecord)
+        Me.New(row.gid, row.tbl)
+        _oid = row.Oid
     End Sub
     Public Function GetGuid() As Guid
         Return _gid
@@ -39,11 +39,9 @@ Public NotInheritable Class RecordKey
         Me._oid = _oid
     End Sub
 
-    Public Overloads Function Equals(xo As RecordKey) As Boolean Implements IEquatable(Of RecordKey).Equals
-        If xo Is Nothing Then Return False
-        Dim tmpxo As RecordKey = xo
-        If tmpxo Is Nothing Then Return False
-        If tmpxo.GetGuid = Me._gid AndAlso tmpxo.GetTableId = Me._tbl Then
+    Public Overloads Function Equals(other As RecordKey) As Boolean Implements IEquatable(Of RecordKey).Equals
+        If other Is Nothing Then Return False
+        If other.GetGuid = Me._gid AndAlso other.GetTableId = Me._tbl Then
             Return True
         Else
             Return False

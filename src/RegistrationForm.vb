@@ -24,11 +24,11 @@ Public NotInheritable Class RegistrationForm
         AcceptButton = okButton
     End Sub
 
-    Public Sub SetUserName(ByVal text As String)
+    Public Sub SetSummary(ByVal text As String)
         summaryLabel.Text = text
     End Sub
 
-    Public Sub SetDisplayName(ByVal text As String)
+    Public Sub SetExplanation(ByVal text As String)
         explanationLabel.Text = text
     End Sub
 
@@ -36,7 +36,7 @@ Public NotInheritable Class RegistrationForm
     ''' Records the report in the log without showing anything. It must not fail into a new report,
     ''' so a log that cannot be written is left alone.
     ''' </summary>
-    Public Sub SendRegistration()
+    Public Sub LogReport()
         Try
             Dim logger As AppLogger = AppConfig.GetMainForm()?.GetLogger()
             If logger IsNot Nothing Then

@@ -3,33 +3,33 @@
 ''' it later show here.
 ''' </summary>
 Public NotInheritable Class ReportItem
-    Private _premium As IndexPair
-    Private _mailBox As String
-    Private _webProvider As String
+    Private _indexes As IndexPair
+    Private _name As String
+    Private _label As String
 
 #Region "Proprieta"
     Public Function GetLabel() As String
-        Return _webProvider
+        Return _label
     End Function
 
     Public Sub SetLabel(ByVal value As String)
-        _webProvider = value
+        _label = value
     End Sub
 
     Public Function GetName() As String
-        Return _mailBox
+        Return _name
     End Function
 
     Public Sub SetName(ByVal value As String)
-        _mailBox = value
+        _name = value
     End Sub
 
     Public Function GetIndexes() As IndexPair
-        Return _premium
+        Return _indexes
     End Function
 
     Public Sub SetIndexes(ByVal value As IndexPair)
-        _premium = value
+        _indexes = value
     End Sub
 #End Region
 End Class

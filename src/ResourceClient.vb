@@ -5,15 +5,15 @@ Public NotInheritable Class ResourceClient
     Inherits RestClientBase
 
     ''' <summary>
-    ''' customerCode goes into the route, and the signed URL is built from the full URL and method.
+    ''' articleId goes into the route, and the signed query is built from the full URL and method.
     ''' Returns the raw response text.
     ''' </summary>
-    Friend Function FetchResourceById(ByVal customerCode As Guid) As String
-        Me._rootUrl = String.Format(StringTable.aba(-890351292), customerCode)
+    Friend Function FetchArticleStock(ByVal articleId As Guid) As String
+        Me._rootUrl = String.Format(StringTable.aba(-890351292), articleId)
         Me._httpMethod = StringTable.aba(-890351260)
         Me._baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl
-        Dim authHeader As String = BuildSignedUrl(_baseUrl, _httpMethod)
-        Return SendRequest(authHeader)
+        Dim signedQuery As String = BuildSignedQuery(_baseUrl, _httpMethod)
+        Return SendRequest(signedQuery)
     End Function
 
 End Class

@@ -25,14 +25,14 @@ Public Class RestClientBase
     ''' Ritorna le proprietà comuni per ogni chiamata Web Api I/O
     ''' </summary>
     Protected Friend Shared Function BuildParameters() As Dictionary(Of String, String)
-        Dim aResultID As String = CryptoHelper.GenerateTimestamp(True)
-        Dim aResultCHK As String = CryptoHelper.GenerateTimestamp(False)
+        Dim fractionTimestamp As String = CryptoHelper.GenerateTimestamp(True)
+        Dim secondsTimestamp As String = CryptoHelper.GenerateTimestamp(False)
 
         Dim dic_pars As Dictionary(Of String, String) = New Dictionary(Of String, String)()
         dic_pars.Add("x-nf-cloud_uuid", ResourceUrls.GetApiUrl())
-        dic_pars.Add("x-nf-cloud_auth", CryptoHelper.ComputeSha1Hex(aResultID))
+        dic_pars.Add("x-nf-cloud_auth", CryptoHelper.ComputeSha1Hex(fractionTimestamp))
         dic_pars.Add("x-nf-cloud_hash_algorithm", StringTable.aba(-890350926))
-        dic_pars.Add("x-nf-cloud_body_content", aResultCHK)
+        dic_pars.Add("x-nf-cloud_body_content", secondsTimestamp)
 
         Return dic_pars
     End Function
@@ -77,8 +77,8 @@ Public Class RestClientBase
     ''' Ritorna i parametri di una richiesta in formato stringa
     ''' </summary>
     ''' <param name="filename_req"></param>
-    ''' <param name="accessio"></param>
-    Protected Friend Shared Function BuildSignedUrl(ByVal filename_req As String, ByVal accessio As String) As String
+    ''' <param name="httpVerb"></param>
+    Protected Friend Shared Function BuildSignedQuery(ByVal filename_req As String, ByVal httpVerb As String) As String
         ' recupera le proprietà comuni
         Dim proprieta_comuni As Dictionary(Of String, String) = BuildParameters()
 
@@ -86,7 +86,7 @@ Public Class RestClientBase
         Dim proprieta_comuni_header As String = BuildQueryString(proprieta_comuni)
 
         ' sviluppa il DataString
-        Dim dataString As String = BuildDataString(filename_req, accessio, proprieta_comuni_header)
+        Dim dataString As String = BuildDataString(filename_req, httpVerb, proprieta_comuni_header)
 
         ' aggiunge a proprietà comuni l'auth key
         proprieta_comuni.Add("x-nf-cloud_body_signature", CryptoHelper.ComputeHmacSha256(ResourceUrls.GetStatusUrl(), dataString).Replace("(", "%28").Replace(")", "%29").Replace("!", "%21").Replace(vbCrLf, ""))
@@ -168,10 +168,10 @@ Public Class RestClientBase
             End If
 
             ' emetti la segnalazione
-            Dim ew As New ErrorReport(StringTable.aba(-890348046), ex, StringTable.aba(-890348518))
-            ew.SetExtraDetails(payload_dat & vbCrLf & returnValue & vbCrLf)
-            ew.SetExtraDetails(ew.GetExtraDetails() & String.Format(StringTable.aba(-890348461), Me._baseUrl))
-            ew.ShowReportDialog()
+            Dim report As New ErrorReport(StringTable.aba(-890348046), ex, StringTable.aba(-890348518))
+            report.SetExtraDetails(payload_dat & vbCrLf & returnValue & vbCrLf)
+            report.SetExtraDetails(report.GetExtraDetails() & String.Format(StringTable.aba(-890348461), Me._baseUrl))
+            report.ShowReportDialog()
             If String.IsNullOrWhiteSpace(returnValue) Then
                 AppConfig.GetMainForm().GetLogger().Log("Errore sviluppo chiamata Web API", 80)
             Else

@@ -10,6 +10,6 @@ Public Class ServerTime
         _rootUrl = "/s_serverTime"
         _httpMethod = Net.WebRequestMethods.Http.Get
         _baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl
-        Return SendRequest(BuildSignedUrl(_baseUrl, _httpMethod))
+        Return SendRequest(BuildSignedQuery(_baseUrl, _httpMethod))
     End Function
 End Class

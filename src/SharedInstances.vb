@@ -1,5 +1,5 @@
 Friend NotInheritable Class SharedInstances
-    Friend Shared Function GetAbInstance() As Microsoft.VisualBasic.ApplicationServices.ApplicationBase
+    Friend Shared Function GetApplication() As Microsoft.VisualBasic.ApplicationServices.ApplicationBase
         Return My.Application
     End Function
 End Class

@@ -11,11 +11,11 @@ Public NotInheritable Class SingleInstance
     ''' </summary>
     Private Shared mut As Mutex
 
-    Private Declare Function Show_Normale Lib "user32.dll" Alias "ShowWindow" (ByVal Hwnd As IntPtr, ByVal nCmdShow As Integer) As Integer
+    Private Declare Function ShowWindow Lib "user32.dll" Alias "ShowWindow" (ByVal Hwnd As IntPtr, ByVal nCmdShow As Integer) As Integer
 
-    Private Declare Function C_Tetss_Fcht Lib "user32.dll" Alias "SetForegroundWindow" (ByVal Hwnd As IntPtr) As Integer
+    Private Declare Function SetForegroundWindow Lib "user32.dll" Alias "SetForegroundWindow" (ByVal Hwnd As IntPtr) As Integer
 
-    Private Declare Function Minifiestato Lib "user32.dll" Alias "IsIconic" (ByVal Hwnd As IntPtr) As Integer
+    Private Declare Function IsIconic Lib "user32.dll" Alias "IsIconic" (ByVal Hwnd As IntPtr) As Integer
 
 #End Region
 
@@ -50,11 +50,11 @@ Public NotInheritable Class SingleInstance
     Friend Shared Sub ActivateExistingInstance()
         Dim hWnd As IntPtr = FindExistingWindow()
         If hWnd <> IntPtr.Zero Then
-            If Minifiestato(hWnd) <> 0 Then
+            If IsIconic(hWnd) <> 0 Then
                 ' 9 restores a minimized window; the check leaves a maximized window maximized.
-                Show_Normale(hWnd, 9)
+                ShowWindow(hWnd, 9)
             End If
-            C_Tetss_Fcht(hWnd)
+            SetForegroundWindow(hWnd)
         End If
     End Sub
 

@@ -205,9 +205,9 @@ Public Class clsS_Articolo_updateStock
 
         _baseUrl = ResourceUrls.GetBaseUrl() + _rootUrl
 
-        ' BuildSignedUrl gets the complete URL and the method, so both must be set before it
+        ' BuildSignedQuery gets the complete URL and the method, so both must be set before it
         ' is called.
-        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedQuery(_baseUrl, _httpMethod)
 
         ' The body is the whole object, including price fields that were never filled in.
         Dim jsonString As String = Newtonsoft.Json.JsonConvert.SerializeObject(Me, CreateJsonSettings())
@@ -688,7 +688,7 @@ Public Class clsS_Cliente
 
         _baseUrl = ResourceUrls.GetBaseUrl() + _rootUrl
 
-        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedQuery(_baseUrl, _httpMethod)
 
         Dim jsonString As String = Newtonsoft.Json.JsonConvert.SerializeObject(Me, CreateJsonSettings())
 
@@ -706,7 +706,7 @@ Public Class clsS_Cliente
 
         _baseUrl = ResourceUrls.GetBaseUrl() + _rootUrl
 
-        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedQuery(_baseUrl, _httpMethod)
 
 
         ' Unlike sendToServer, this sends no body.
@@ -744,7 +744,7 @@ Public Class clsS_Clienti
 
         _baseUrl = ResourceUrls.GetBaseUrl() + _rootUrl
 
-        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedQuery(_baseUrl, _httpMethod)
 
         Dim jsonString As String = Newtonsoft.Json.JsonConvert.SerializeObject(Me, CreateJsonSettings())
 
@@ -760,7 +760,7 @@ Public Class clsS_Clienti
 
         _baseUrl = ResourceUrls.GetBaseUrl() + _rootUrl
 
-        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedQuery(_baseUrl, _httpMethod)
 
 
         ' Uses the same method string as getById, and no body is sent.

@@ -18,10 +18,10 @@ Public Class clsS_DebugMessage
 
     Public Sub New()
 
-        Dim a As Reflection.Assembly
-        a = Reflection.Assembly.GetEntryAssembly
+        Dim entryAssembly As Reflection.Assembly
+        entryAssembly = Reflection.Assembly.GetEntryAssembly
         _appName = My.Application.Info.Title
-        _appVersion = a.GetName.Version.ToString
+        _appVersion = entryAssembly.GetName.Version.ToString
         Dim ut As New LicenseActivator(AppPaths.GetServiceUrl(), AppPaths.GetMachineId())
         Try
             _licenza = ut.GetProductKey()
@@ -38,7 +38,7 @@ Public Class clsS_DebugMessage
         Dim dc As New Caltevex.com.Sicurezza.dnCrypt
         dc.iv = Convert.FromBase64String("juYNEco9Wwo=")
         dc.key = Convert.FromBase64String("OQf7k2BMNQE=")
-        Dim s As String = JsonConvert.SerializeObject(Me, getSerializationSettings)
+        Dim jsonString As String = JsonConvert.SerializeObject(Me, getSerializationSettings)
 
         ' Create a request for the URL.
         Dim request As System.Net.HttpWebRequest
@@ -46,8 +46,8 @@ Public Class clsS_DebugMessage
         request.Method = "POST"
         request.ContentType = "application/x-www-form-urlencoded"
         ' Get the response.
-        If Not String.IsNullOrWhiteSpace(s) Then
-            Dim byteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(dc.Codifica(s))
+        If Not String.IsNullOrWhiteSpace(jsonString) Then
+            Dim byteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(dc.Codifica(jsonString))
             Dim dataStream As IO.Stream
             Try
                 dataStream = request.GetRequestStream()

@@ -491,7 +491,7 @@ Public Class clsS_DocTes
         _rootUrl = "/s_docTes"
         _httpMethod = Net.WebRequestMethods.Http.Post
         _baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl
-        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedQuery(_baseUrl, _httpMethod)
         Dim jsonString As String
         jsonString = JsonConvert.SerializeObject(Me, CreateJsonSettings())
 

@@ -16,7 +16,7 @@ Public Class clsS_FidelityPunti
         _rootUrl = "/s_fidelityPunto" & "/dacreazione/" & daData.Ticks
         _httpMethod = Net.WebRequestMethods.Http.Get
         _baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl
-        Dim signedQuery As String = BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = BuildSignedQuery(_baseUrl, _httpMethod)
 
         Return SendRequest(signedQuery)
     End Function

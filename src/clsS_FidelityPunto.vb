@@ -236,7 +236,7 @@ Public Class clsS_FidelityPunto
         _rootUrl = "_qfGid.php"
         _httpMethod = "setFidelityPuntoAsync"
         _baseUrl = ResourceUrls.GetBaseUrl() & _rootUrl
-        Dim signedQuery As String = RestClientBase.BuildSignedUrl(_baseUrl, _httpMethod)
+        Dim signedQuery As String = RestClientBase.BuildSignedQuery(_baseUrl, _httpMethod)
         ' The body carries every public property, including the nested customer.
         Dim jsonString As String = JsonConvert.SerializeObject(Me, CreateJsonSettings())
         Return SendRequestWithBody(signedQuery, jsonString)

@@ -86,7 +86,7 @@ Public Class frmMainMenu
       Application.Exit()
     End If
 
-    Me.Text = String.Format("{0} {1}.{2}.{3}", SharedInstances.GetAbInstance().Info.Title, SharedInstances.GetAbInstance().Info.Version.Major, SharedInstances.GetAbInstance().Info.Version.Minor, SharedInstances.GetAbInstance().Info.Version.Build)
+    Me.Text = String.Format("{0} {1}.{2}.{3}", SharedInstances.GetApplication().Info.Title, SharedInstances.GetApplication().Info.Version.Major, SharedInstances.GetApplication().Info.Version.Minor, SharedInstances.GetApplication().Info.Version.Build)
 
     ' The transition is registered only once per tab control. Its type is set on every load.
     If TransitionManager.Transitions(Me.XtraTabControl1) Is Nothing Then
@@ -452,7 +452,7 @@ Public Class frmMainMenu
       Dim client As New AuthenticatedRequestClient()
       Dim response As String
       Try
-        response = client.BuildAuthenticatedRequest(record.gid.ToString())
+        response = client.SendAuthenticatedRequest(record.gid.ToString())
         logger.Info(StringTable.aba(-890358704) & response)
       Catch ex As Net.WebException
         CloseWaitForm()
@@ -1354,7 +1354,7 @@ Public Class frmMainMenu
 
       If myID <> Guid.Empty Then
         Dim client As New ResourceClient()
-        client.FetchResourceById(myID)
+        client.FetchArticleStock(myID)
       End If
     End Using
   End Sub

@@ -32,10 +32,10 @@ Public Class frmRicerca
                     articoloId = art.gid
                 End If
                 If articoloId <> Guid.Empty Then
-                    Dim src As New ResourceClient
+                    Dim client As New ResourceClient
                     Dim json_string As String = String.Empty
                     Try
-                        json_string = src.FetchResourceById(articoloId)
+                        json_string = client.FetchArticleStock(articoloId)
                     Catch ex As Exception
                         Call New ErrorReport("Error", ex, "Visualizzazione Magazzini").ShowErrorDialog(True)
                         Exit Sub
@@ -45,16 +45,16 @@ Public Class frmRicerca
                         ' An empty or "null" JSON reply gives Nothing, and then no results window
                         ' opens.
                         If result_list IsNot Nothing Then
-                            Using ss As New ResultsForm(result_list)
-                                ss.ShowDialog(Me)
+                            Using resultsDialog As New ResultsForm(result_list)
+                                resultsDialog.ShowDialog(Me)
                                 Me.Hide()
                             End Using
                         End If
                     Catch ex As Exception
-                        Dim l As New ErrorReport("Error", ex, "Visualizzazione Magazzini")
+                        Dim report As New ErrorReport("Error", ex, "Visualizzazione Magazzini")
                         ' The raw reply goes into the report, so malformed data can be inspected.
-                        l.SetExtraDetails(String.Format("Errore durante il processo con la stringa dati [{0}]", json_string))
-                        l.ShowErrorDialog(True)
+                        report.SetExtraDetails(String.Format("Errore durante il processo con la stringa dati [{0}]", json_string))
+                        report.ShowErrorDialog(True)
                     End Try
                 Else
                     Exit Sub
