@@ -626,10 +626,10 @@ Public Class frmMainMenu
   ''' </summary>
   Friend Shared Function IsSuccessResult(ByVal _json As String) As Boolean
 
-    Dim ror As clsRisultatoOperazione
+    Dim result As clsRisultatoOperazione
     Try
 
-      ror = Newtonsoft.Json.JsonConvert.DeserializeObject(Of clsRisultatoOperazione)(_json)
+      result = Newtonsoft.Json.JsonConvert.DeserializeObject(Of clsRisultatoOperazione)(_json)
 
     Catch ex As Exception
       Dim report As New ErrorReport(StringTable.aba(-890342502), ex, StringTable.aba(-890342477))
@@ -639,7 +639,7 @@ Public Class frmMainMenu
       Return False
     End Try
 
-    Return ror IsNot Nothing AndAlso ror.portalResult = StringTable.aba(-890342865)
+    Return result IsNot Nothing AndAlso result.portalResult = StringTable.aba(-890342865)
   End Function
 
   Private Sub DownloadUpdates()
@@ -649,8 +649,8 @@ Public Class frmMainMenu
     End If
 
     logger.Info(StringTable.aba(-890359159))
-    Dim clients As Integer = ToggleTipologiaFeedback(True)
-    Dim points As Integer = ToggleFidelityPunto(True)
+    Dim clients As Integer = ImportNewClients(True)
+    Dim points As Integer = ImportNewFidelityPoints(True)
     Try
       logger.Info(String.Format(StringTable.aba(-890359123), clients, points))
     Catch
@@ -817,10 +817,10 @@ Public Class frmMainMenu
   ''' today. Server time is read before the import, so records created during the import are asked
   ''' for again next time. The watermark moves only when the import returns 0 or more.
   ''' </summary>
-  Private Function ToggleTipologiaFeedback(ByVal generaNotifica As Boolean) As Integer
+  Private Function ImportNewClients(ByVal generaNotifica As Boolean) As Integer
     logger.Info(StringTable.aba(-890355868))
-    Dim vctNotaryQ As caltevex.com.DNSettings = SettingsProvider.GetSettings()
-    Dim lastInsertTime As Date = vctNotaryQ.getValue(StringTable.aba(-890355831), DateAdd(DateInterval.Day, -20, Today), StringTable.aba(-890355809))
+    Dim settings As caltevex.com.DNSettings = SettingsProvider.GetSettings()
+    Dim lastInsertTime As Date = settings.getValue(StringTable.aba(-890355831), DateAdd(DateInterval.Day, -20, Today), StringTable.aba(-890355809))
     Dim myTime As DateTime = Now
     Try
       myTime = GetServerDate()
@@ -839,21 +839,21 @@ Public Class frmMainMenu
         siglaPV = azienda.siglaPV
       Else
         logger.Warning(StringTable.aba(-890355822))
-        Dim bd As New ErrorReport("Lo store non e' associato a nessuna azienda", Nothing, "Stiamo cercando di creare il legame, ci vorrà qualche secondo...")
-        bd.ShowErrorDialog(True)
+        Dim report As New ErrorReport("Lo store non e' associato a nessuna azienda", Nothing, "Stiamo cercando di creare il legame, ci vorrà qualche secondo...")
+        report.ShowErrorDialog(True)
       End If
 
       If String.IsNullOrWhiteSpace(siglaPV) Then
         GetLogger().Warning(StringTable.aba(-890356223))
       End If
 
-      Dim lngNotification As Integer = ImportClientsSince(lastInsertTime, generaNotifica)
+      Dim importedCount As Integer = ImportClientsSince(lastInsertTime, generaNotifica)
 
-      If lngNotification >= 0 Then
-        vctNotaryQ.setValue(StringTable.aba(-890355831), CStr(myTime), StringTable.aba(-890355809))
+      If importedCount >= 0 Then
+        settings.setValue(StringTable.aba(-890355831), CStr(myTime), StringTable.aba(-890355809))
       End If
 
-      Return lngNotification
+      Return importedCount
     Finally
       If _s IsNot Nothing Then
         _s.Dispose()
@@ -898,7 +898,7 @@ Public Class frmMainMenu
 
     ' The value is read as a DateTime tick count: 10,000,000 ticks make one second, and
     ' 864,000,000,000 make one day.
-    Return New DateTime(Convert.ToInt64(result.dateTime))
+    Return New DateTime(result.dateTime)
   End Function
 
   ''' <summary>
@@ -908,16 +908,16 @@ Public Class frmMainMenu
   ''' </summary>
   Private Function ImportClientsSince(ByVal startDate As Date, ByVal notify As Boolean) As Integer
     logger.Info(String.Format(StringTable.aba(-890355985), startDate))
-    Dim importQ As New clsS_Clienti
+    Dim request As New clsS_Clienti
     Dim jsonResponse As String = String.Empty
     Try
-      jsonResponse = importQ.getByDate(startDate)
-    Catch enex As Net.WebException
-      logger.LogException(StringTable.aba(-890357475), enex)
+      jsonResponse = request.getByDate(startDate)
+    Catch webEx As Net.WebException
+      logger.LogException(StringTable.aba(-890357475), webEx)
       CloseWaitForm()
       CountWorker.ReportProgress(-9, StringTable.aba(-890357441))
 
-      Dim report As New ErrorReport(StringTable.aba(-890358594), enex, StringTable.aba(-890358563))
+      Dim report As New ErrorReport(StringTable.aba(-890358594), webEx, StringTable.aba(-890358563))
       report.ShowReportDialog()
       Return -10
     Catch ex As Exception
@@ -932,10 +932,10 @@ Public Class frmMainMenu
     Dim response As clsS_Clienti = Nothing
     Try
       response = Newtonsoft.Json.JsonConvert.DeserializeObject(Of clsS_Clienti)(jsonResponse)
-    Catch enex As Net.WebException
-      logger.LogException(StringTable.aba(-890357475), enex)
+    Catch webEx As Net.WebException
+      logger.LogException(StringTable.aba(-890357475), webEx)
 
-      Dim report As New ErrorReport(StringTable.aba(-890357735), enex, StringTable.aba(-890357703))
+      Dim report As New ErrorReport(StringTable.aba(-890357735), webEx, StringTable.aba(-890357703))
       report.ShowReportDialog()
       Return -9
     Catch ex As Exception
@@ -955,29 +955,29 @@ Public Class frmMainMenu
 
     Using s As New Session
 
-      Dim qType As Integer = response.clienti.Count
+      Dim total As Integer = response.clienti.Count
 
-      If qType = 0 Then
+      If total = 0 Then
         CloseWaitForm()
         logger.Notice(StringTable.aba(-890357522))
         Return 0
       End If
 
-      logger.Info(StringTable.aba(-890357536) & CStr(qType))
+      logger.Info(StringTable.aba(-890357536) & CStr(total))
 
       ' index starts at 1 and grows only after a successful save, so index - 1 is the saved
       ' count. For example, 5 received with 1 failing gives index 5 and a return of 4.
       Dim index As Integer = 1
 
-      Dim q As New GuidBatchDto
-      For Each alt As clsS_Cliente In response.clienti
-        logger.Info(String.Format(StringTable.aba(-890356986), index, qType))
+      Dim guidBatch As New GuidBatchDto
+      For Each client As clsS_Cliente In response.clienti
+        logger.Info(String.Format(StringTable.aba(-890356986), index, total))
 
         Try
-          Dim xpoCliente As cliente = alt.getXpoObject(s)
+          Dim xpoCliente As cliente = client.getXpoObject(s)
           xpoCliente.Save()
 
-          If alt.ReferenceId <> Guid.Empty Then q.add(alt.ReferenceId)
+          If client.ReferenceId <> Guid.Empty Then guidBatch.add(client.ReferenceId)
 
           Try
             ' Each saved customer is also written to rTblQ. A failure here is only logged and
@@ -998,7 +998,7 @@ Public Class frmMainMenu
 
           Continue For
         End Try
-        logger.Notice(StringTable.aba(-890357234) & CStr(alt.idCliente))
+        logger.Notice(StringTable.aba(-890357234) & CStr(client.idCliente))
       Next
       ' A positive progress value sends CountWorker_ProgressChanged down its success branch.
       CountWorker.ReportProgress(index, CStr(index - 1) & StringTable.aba(-890357226))
@@ -1011,7 +1011,7 @@ Public Class frmMainMenu
   ''' Downloads points since the newest local point for this siglaPV, by dataCreazione. With no
   ''' local point it starts from the fixed early date, which means the whole history.
   ''' </summary>
-  Private Function ToggleFidelityPunto(ByVal generaNotifica As Boolean) As Integer
+  Private Function ImportNewFidelityPoints(ByVal generaNotifica As Boolean) As Integer
     logger.Info(StringTable.aba(-890357192))
     Using s As New Session
       Dim azienda As azi = LoadCompany(s)
@@ -1021,8 +1021,8 @@ Public Class frmMainMenu
         siglaPV = azienda.siglaPV
       Else
         logger.Warning(StringTable.aba(-890355822))
-        Dim bd As New ErrorReport("Lo store non e' associato a nessuna azienda", Nothing, "Stiamo cercando di creare il legame, ci vorrà qualche secondo...")
-        bd.ShowErrorDialog(True)
+        Dim report As New ErrorReport("Lo store non e' associato a nessuna azienda", Nothing, "Stiamo cercando di creare il legame, ci vorrà qualche secondo...")
+        report.ShowErrorDialog(True)
       End If
 
       Dim xpCollPunto As New XPCollection(Of fidelityPunto)(s, DevExpress.Data.Filtering.CriteriaOperator.Parse("siglaPV=?", siglaPV))
@@ -1080,29 +1080,29 @@ Public Class frmMainMenu
 
     Using s As New Session
 
-      Dim qType As Integer = responsePunti.punti.Count
+      Dim total As Integer = responsePunti.punti.Count
 
-      If qType = 0 Then
+      If total = 0 Then
         CloseWaitForm()
         logger.Notice(StringTable.aba(-890357522))
         Return 0
       End If
 
-      logger.Info(StringTable.aba(-890370707) & CStr(qType))
+      logger.Info(StringTable.aba(-890370707) & CStr(total))
 
       Dim index As Integer = 1
 
-      Dim q As New GuidBatchDto
+      Dim guidBatch As New GuidBatchDto
       For Each point As clsS_FidelityPunto In responsePunti.punti
-        SetWaitDescription(String.Format(StringTable.aba(-890370699), index, qType))
+        SetWaitDescription(String.Format(StringTable.aba(-890370699), index, total))
 
-        logger.Info(String.Format(StringTable.aba(-890370642), index, qType))
+        logger.Info(String.Format(StringTable.aba(-890370642), index, total))
         Try
           Dim xpoPunto As fidelityPunto = point.getXpoObject(s)
           xpoPunto.Save()
 
           If point.RowGuid <> Guid.Empty Then
-            q.add(point.RowGuid)
+            guidBatch.add(point.RowGuid)
           End If
 
           Try
@@ -1125,13 +1125,13 @@ Public Class frmMainMenu
       ' The RowGuid batch is sent once after the loop. A failure here is reported and logged,
       ' but it does not change the returned count.
       Try
-        If q.gids.Count > 0 Then
-          Dim sx As String = q.sendToServer()
-          If IsSuccessResult(sx) = False Then
-            Dim bm As New ErrorReport(StringTable.aba(-890370972), Nothing, StringTable.aba(-890370922))
-            bm.SetExtraDetails(sx)
-            bm.ShowReportDialog()
-            GetLogger().Warning(StringTable.aba(-890370883) & sx)
+        If guidBatch.gids.Count > 0 Then
+          Dim response As String = guidBatch.sendToServer()
+          If IsSuccessResult(response) = False Then
+            Dim report As New ErrorReport(StringTable.aba(-890370972), Nothing, StringTable.aba(-890370922))
+            report.SetExtraDetails(response)
+            report.ShowReportDialog()
+            GetLogger().Warning(StringTable.aba(-890370883) & response)
           End If
         End If
       Catch ex As Exception
@@ -1177,9 +1177,9 @@ Public Class frmMainMenu
   End Sub
 
   <System.Diagnostics.DebuggerStepThrough()>
-  Friend Sub SetWaitDescription(title As String)
+  Friend Sub SetWaitDescription(description As String)
     Try
-      DevExpress.XtraSplashScreen.SplashScreenManager.Default.SetWaitFormDescription(title)
+      DevExpress.XtraSplashScreen.SplashScreenManager.Default.SetWaitFormDescription(description)
     Catch
 
     End Try
@@ -1329,8 +1329,7 @@ Public Class frmMainMenu
       .report = "Log Req.:" + Date.Now.ToString("yyyy_MM_dd_HH_mm_ss")
     }
 
-    Dim sOut As String = sendDebugService.sendToServer()
-    Return sOut
+    Return sendDebugService.sendToServer()
   End Function
 
   Private Sub SearchButton_Click(sender As Object, e As EventArgs) Handles SearchButton.Click
@@ -1373,14 +1372,14 @@ Public Class frmMainMenu
     syncPaused = True
     RetryTimer.Enabled = False
 
-    Dim X As New frm_da_data_a_data()
+    Dim dialog As New frm_da_data_a_data()
     Try
-      If X.ShowDialog(Me) = DialogResult.OK AndAlso DevExpress.XtraEditors.XtraMessageBox.Show(String.Format(StringTable.aba(-890371606), X.daData, X.aData), StringTable.aba(-890341248), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+      If dialog.ShowDialog(Me) = DialogResult.OK AndAlso DevExpress.XtraEditors.XtraMessageBox.Show(String.Format(StringTable.aba(-890371606), dialog.daData, dialog.aData), StringTable.aba(-890341248), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 
-        DocumentBatchSender.SendDocumentsBetween(X.daData, X.aData, logger)
+        DocumentBatchSender.SendDocumentsBetween(dialog.daData, dialog.aData, logger)
       End If
     Finally
-      X.Dispose()
+      dialog.Dispose()
     End Try
   End Sub
 
