@@ -11,11 +11,11 @@ Public NotInheritable Class SingleInstance
     ''' </summary>
     Private Shared mut As Mutex
 
-    Private Declare Function ShowWindow Lib "user32.dll" Alias "ShowWindow" (ByVal Hwnd As IntPtr, ByVal nCmdShow As Integer) As Integer
+    Private Declare Function ShowWindow Lib "user32.dll" (ByVal Hwnd As IntPtr, ByVal nCmdShow As Integer) As Integer
 
-    Private Declare Function SetForegroundWindow Lib "user32.dll" Alias "SetForegroundWindow" (ByVal Hwnd As IntPtr) As Integer
+    Private Declare Function SetForegroundWindow Lib "user32.dll" (ByVal Hwnd As IntPtr) As Integer
 
-    Private Declare Function IsIconic Lib "user32.dll" Alias "IsIconic" (ByVal Hwnd As IntPtr) As Integer
+    Private Declare Function IsIconic Lib "user32.dll" (ByVal Hwnd As IntPtr) As Integer
 
 #End Region
 
